@@ -748,13 +748,14 @@ Public Class M_NG_Global
         Return Instr.Status = 0
 
     End Function
-    Public Shared Sub VISAClose(ByRef Instr As InstrumentConnection)
+    Public Shared Function VISAClose(ByRef Instr As InstrumentConnection) As Boolean
         ' IsOpen is cleared even if viClose fails.
         If Instr.IsOpen Then
             Instr.Status = viClose(Instr.InstrumentHandle)
             Instr.IsOpen = False
         End If
-    End Sub
+        Return Instr.Status = 0
+    End Function
     '-----------------
     'SCPI
     '-----------------

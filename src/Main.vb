@@ -555,6 +555,33 @@ Public Class Main
 
     End Sub
 
+    ''' <summary>
+    ''' With Outputs Digital I/O Synchronization set, only the first connected supply is switched
+    ''' on; its digital I/O then starts the others, as Prepare Digital I/O Sync. set them up.
+    ''' </summary>
+    Private Sub AllOutputsOn()
+
+        Dim PSupply As PSupply
+
+        For Each PSupply In PowerSupply
+            If PSupply.IsConnected Then
+                PSupply.OutputOn = True
+                If OutputMasterSlave Then Exit For
+            End If
+        Next
+
+    End Sub
+
+    Private Sub AllOutputsOff()
+
+        Dim PSupply As PSupply
+
+        For Each PSupply In PowerSupply
+            If PSupply.IsConnected Then PSupply.OutputOn = False
+        Next
+
+    End Sub
+
     Private Sub PrepareAllNGx()
 
         Dim PSupply As PSupply

@@ -1120,6 +1120,14 @@ Public Sub TryConnect()
     Next
   End Sub
 
+  Private Sub Ch1Button_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Ch1Button.Click
+    OutputSelect(0) = Not OutputSelect(0)
+  End Sub
+
+  Private Sub Ch2Button_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Ch2Button.Click
+    OutputSelect(1) = Not OutputSelect(1)
+  End Sub
+
   Private Sub NGMScriptButton_Click(sender As Object, e As EventArgs) Handles NGMScriptButton.Click
     SendSCPIScript()
   End Sub

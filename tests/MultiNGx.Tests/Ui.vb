@@ -1,0 +1,212 @@
+Imports System.Collections.Concurrent
+Imports System.IO
+Imports System.Threading
+
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
+''' <summary>
+''' Runs the tests' form code on one UI thread and answers the program's modal dialogs there, as a
+''' user would: each expected dialog in turn gets its values and a DialogResult. A message box
+''' that no test expects is answered OK and its text kept in Messages.
+''' </summary>
+Public Module Ui
+
+    Private ReadOnly Work As New BlockingCollection(Of Action)
+    Private ReadOnly Expected As New Queue(Of Func(Of Form, Boolean))
+    Public ReadOnly Messages As New List(Of String)
+    Private AnswerTimer As Windows.Forms.Timer
+
+    Sub New()
+        Dim Worker As New Thread(Sub()
+                                     For Each Job In Work.GetConsumingEnumerable()
+                                         Job()
+                                     Next
+                                 End Sub)
+        Worker.IsBackground = True
+        Worker.SetApartmentState(ApartmentState.STA)
+        Worker.Start()
+        Environment.SetEnvironmentVariable("VISA_SIM_INSTRUMENTS", Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "instruments.txt"))
+    End Sub
+
+    ''' <summary>
+    ''' Runs Body on the UI thread with a new, empty data folder, and closes the program's main
+    ''' window afterwards if Body opened it.
+    ''' </summary>
+    Public Sub Run(Body As Action)
+        Dim Failure As Exception = Nothing
+        Using Done As New ManualResetEventSlim
+            Work.Add(Sub()
+                         Try
+                             If AnswerTimer Is Nothing Then
+                                 AnswerTimer = New Windows.Forms.Timer With {.Interval = 50}
+                                 AddHandler AnswerTimer.Tick, AddressOf AnswerDialogs
+                                 AnswerTimer.Start()
+                             End If
+                             Expected.Clear()
+                             Messages.Clear()
+                             NewDataFolder()
+                             Body()
+                             Assert.Empty(Expected)
+                         Catch ex As Exception
+                             Failure = ex
+                         Finally
+                             Multi_NGx.My.MyProject.Forms.Main = Nothing
+                             Done.Set()
+                         End Try
+                     End Sub)
+            If Not Done.Wait(180000) Then Throw New TimeoutException("UI thread did not finish")
+        End Using
+        If Failure IsNot Nothing Then Runtime.ExceptionServices.ExceptionDispatchInfo.Capture(Failure).Throw()
+    End Sub
+
+    ''' <summary>
+    ''' Points the application data folder at a new scratch folder and returns the program's data
+    ''' folder inside it (which does not exist yet).
+    ''' </summary>
+    Public Function NewDataFolder() As String
+        Dim Scratch As String = Path.Combine(Path.GetTempPath(), "multingx-tests", Guid.NewGuid().ToString("N"))
+        Directory.CreateDirectory(Scratch)
+        Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", Scratch)
+        Return DataPath()
+    End Function
+
+    Public Function DataPath() As String
+        Return Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData), "VelreFen", "MultiNGx")
+    End Function
+
+    ''' <summary>
+    ''' The next modal dialog is to be a T: Setup fills it in, then it closes with Result.
+    ''' </summary>
+    Public Sub Expect(Of T As Form)(Setup As Action(Of T), Result As DialogResult)
+        Expected.Enqueue(Function(f As Form)
+                             If Not TypeOf f Is T Then Return False
+                             If Setup IsNot Nothing Then Setup(DirectCast(f, T))
+                             f.DialogResult = Result
+                             Return True
+                         End Function)
+    End Sub
+
+    ''' <summary>
+    ''' The next modal dialog is to be a message box, answered with Result.
+    ''' </summary>
+    Public Sub ExpectMessage(Result As DialogResult)
+        Expected.Enqueue(Function(f As Form)
+                             If Not IsMessageBox(f) Then Return False
+                             Messages.Add(MessageText(f))
+                             f.DialogResult = Result
+                             Return True
+                         End Function)
+    End Sub
+
+    ''' <summary>
+    ''' The next modal dialog is to be a file dialog; it is given FileName and confirmed.
+    ''' </summary>
+    Public Sub ExpectFile(FileName As String)
+        Expected.Enqueue(Function(f As Form)
+                             Dim Controls = AllControls(f)
+                             Dim Name = Controls.OfType(Of ComboBox)().FirstOrDefault(Function(c) c.DropDownStyle = ComboBoxStyle.DropDown)
+                             Dim Confirm = Controls.OfType(Of Button)().FirstOrDefault(Function(b) b.Text = "Open" OrElse b.Text = "Save")
+                             If Name Is Nothing OrElse Confirm Is Nothing Then Return False
+                             Name.Text = FileName
+                             Confirm.PerformClick()
+                             Return True
+                         End Function)
+    End Sub
+
+    Private Function IsMessageBox(f As Form) As Boolean
+        Return f.GetType().Name = "MessageBoxForm"
+    End Function
+
+    Private Function MessageText(f As Form) As String
+        Dim Field = f.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+        Return If(Field Is Nothing, f.Text, CStr(Field.GetValue(f)))
+    End Function
+
+    Public Function AllControls(Parent As Control) As List(Of Control)
+        Dim Found As New List(Of Control)
+        For Each c As Control In Parent.Controls
+            Found.Add(c)
+            Found.AddRange(AllControls(c))
+        Next
+        Return Found
+    End Function
+
+    Private Sub AnswerDialogs(sender As Object, e As EventArgs)
+        For Each f As Form In Application.OpenForms.Cast(Of Form)().ToList()
+            If Not (f.Visible AndAlso f.Modal) OrElse f.DialogResult <> DialogResult.None Then Continue For
+            If Expected.Count > 0 AndAlso Expected.Peek()(f) Then
+                Expected.Dequeue()
+            ElseIf IsMessageBox(f) Then
+                Messages.Add(MessageText(f))
+                f.DialogResult = DialogResult.OK
+            Else
+                Messages.Add("Unexpected dialog " & f.GetType().Name)
+                f.DialogResult = DialogResult.Cancel
+            End If
+        Next
+    End Sub
+
+    ''' <summary>
+    ''' Pumps window messages for about Milliseconds, so that timers and dialogs run.
+    ''' </summary>
+    Public Sub Pump(Milliseconds As Integer)
+        Dim Start As Integer = Environment.TickCount
+        Do
+            Application.DoEvents()
+            Thread.Sleep(5)
+        Loop While Environment.TickCount - Start < Milliseconds
+    End Sub
+
+    ''' <summary>
+    ''' Starts the program's main window as the program does, with Settings (if given) as the
+    ''' settings file in its data folder.
+    ''' </summary>
+    Public Function StartMain(Optional Settings As String = Nothing) As Main
+        If Settings IsNot Nothing Then
+            Directory.CreateDirectory(DataPath())
+            File.WriteAllText(Path.Combine(DataPath(), "settings.sup"), Settings)
+        End If
+        Dim Window As Main = Multi_NGx.My.MyProject.Forms.Main
+        Window.Show()
+        Pump(100)
+        Return Window
+    End Function
+
+    ''' <summary>
+    ''' The grid cell with the given index (row by row, from 0), found by its channel numbers.
+    ''' </summary>
+    Public Function Cell(Window As Main, Index As Integer) As PSupply
+        Return Window.Controls.OfType(Of PSupply)().Single(Function(p) p.ChannelDisplay(0).CellNumber = 2 * Index + 1)
+    End Function
+
+    Public Function Cells(Window As Main) As List(Of PSupply)
+        Return Window.Controls.OfType(Of PSupply)().OrderBy(Function(p) p.ChannelDisplay(0).CellNumber).ToList()
+    End Function
+
+End Module
+
+''' <summary>
+''' Builds settings files in the program's own format.
+''' </summary>
+Public Module SettingsText
+
+    ''' <summary>
+    ''' The lines after the cells: no shared resources, then the flags and start actions in the
+    ''' order SaveSettings writes them (Outputs Digital I/O Synchronization first, BMS path last).
+    ''' </summary>
+    Public Const NoStartActions As String = "0|0|0|0|0|0|0||0|3.8|0|1|0|0|0|1|0|"
+
+    ''' <summary>
+    ''' A grid of Columns x Rows two-channel cells, cell i with resource Resources(i) (or none),
+    ''' 5 V and 1 A set on each channel, showing its channels.
+    ''' </summary>
+    Public Function Grid(Columns As Integer, Rows As Integer, Resources As String(), Optional Tail As String = NoStartActions) As String
+        Dim Lines As New List(Of String) From {"RS_MultiNGx_SETUP", Columns.ToString, Rows.ToString}
+        For i As Integer = 0 To Columns * Rows - 1
+            Lines.AddRange({"0", If(i < Resources.Length, Resources(i), ""), "2", "5", "1", "5", "1", "1", "0"})
+        Next
+        Lines.AddRange(Tail.Split("|"c))
+        Return String.Join(vbCrLf, Lines) & vbCrLf
+    End Function
+
+End Module
