@@ -40,6 +40,9 @@ Public Class Main
         Dim Column As Byte
         Dim Row As Byte
 
+        ' Cells of an earlier grid (Load Settings, or a start whose settings file broke off) go
+        ' first, so they don't stay on top of the new ones.
+        KillPowerSupplies()
         PowerSupply(0) = New PSupply
         ' The window size comes from one cell's size plus the frame and menu. For example, 2
         ' columns of 400 px give 2 * 400 + 16 = 816 wide, and 4 rows of 150 px give 4 * 150 + 63 =

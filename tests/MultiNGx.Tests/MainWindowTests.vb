@@ -2,9 +2,6 @@ Imports System.IO
 
 Public Class MainWindowTests
 
-    Const NGM1 As String = "USB0::0x1234::0x5678::200001::INSTR"
-    Const NGM2 As String = "USB0::0x1234::0x5678::200002::INSTR"
-
     <Fact>
     Sub StartBuildsTheGridOfTheSettingsFile()
         Ui.Run(Sub()
@@ -16,6 +13,158 @@ Public Class MainWindowTests
                    Assert.True(Grid1(1).Top > Grid1(0).Top)
                    Assert.Equal(4, Grid1(1).ChannelDisplay(1).CellNumber)
                    Assert.Empty(Ui.Messages)
+               End Sub)
+    End Sub
+
+    <Fact>
+    Sub FirstStartAsksForTheLayoutAndClosingSavesIt()
+        Ui.Run(Sub()
+                   Ui.Expect(Of Layout)(Sub(d)
+                                            d.ColumnCount = 3
+                                            d.RowCount = 1
+                                        End Sub, DialogResult.OK)
+                   Dim Window = Ui.StartMain()
+                   Assert.Equal(3, Ui.Cells(Window).Count)
+                   Ui.CloseMain()
+                   Dim Saved = File.ReadAllLines(Path.Combine(Ui.DataPath(), "settings.sup"))
+                   Assert.Equal({"RS_MultiNGx_SETUP", "3", "1"}, Saved.Take(3).ToArray())
+               End Sub)
+    End Sub
+
+    <Fact>
+    Sub LayoutRebuildsTheGridOnlyWhenTheUserAgrees()
+        Ui.Run(Sub()
+                   Dim Window = Ui.StartMain(Grid(1, 2, {NGM1}))
+                   Ui.Expect(Of Layout)(Sub(d)
+                                            d.ColumnCount = 2
+                                            d.RowCount = 2
+                                        End Sub, DialogResult.OK)
+                   Ui.ExpectMessage(DialogResult.Yes)
+                   Window.LayoutToolStripMenuItem.PerformClick()
+                   Assert.Equal(4, Ui.Cells(Window).Count)
+                   Assert.True(Ui.Cell(Window, 1).Left > Ui.Cell(Window, 0).Left)
+
+                   Ui.Expect(Of Layout)(Sub(d) d.ColumnCount = 3, DialogResult.OK)
+                   Ui.ExpectMessage(DialogResult.No)
+                   Window.LayoutToolStripMenuItem.PerformClick()
+                   Assert.Equal(4, Ui.Cells(Window).Count)
+               End Sub)
+    End Sub
+
+    <Fact>
+    Sub StartupConfigurationKeepsOkLeavesCancelAndActsAtTheNextStart()
+        Ui.Run(Sub()
+                   Dim Window = Ui.StartMain(Grid(1, 1, {NGM1}))
+                   Ui.Expect(Of StartupConfig)(Sub(d)
+                                                   d.ConnectCheckBox.Checked = True
+                                                   d.SetVoltageCheckBox.Checked = True
+                                                   d.VoltageNumericUpDown.Value = 4.2D
+                                                   d.SetOutputCheckBox.Checked = True
+                                                   d.OutputOnRadioButton.Checked = True
+                                               End Sub, DialogResult.OK)
+                   Window.StartupConfigurationToolStripMenuItem.PerformClick()
+                   Ui.Expect(Of StartupConfig)(Sub(d)
+                                                   Assert.True(d.Connect)
+                                                   Assert.Equal(4.2, d.Voltage)
+                                                   d.VoltageNumericUpDown.Value = 3D
+                                                   d.ConnectCheckBox.Checked = False
+                                               End Sub, DialogResult.Cancel)
+                   Window.StartupConfigurationToolStripMenuItem.PerformClick()
+                   Ui.CloseMain()
+                   Assert.Equal(5.0, SetVoltage(NGM1, 1))
+
+                   Window = Ui.StartMain()
+                   Assert.True(Ui.Cell(Window, 0).IsConnected)
+                   Assert.Equal(4.2, SetVoltage(NGM1, 1))
+                   Assert.Equal(4.2, SetVoltage(NGM1, 2))
+                   Assert.Equal("1", Ask(NGM1, "OUTP:GEN?"))
+               End Sub)
+    End Sub
+
+    <Fact>
+    Sub SaveSettingsAsThenLoadGivesBackGridResourcesValuesAndFlags()
+        Ui.Run(Sub()
+                   Dim Window = Ui.StartMain(Grid(1, 2, {NGM1, NGM2}))
+                   Ui.Cell(Window, 1).ChannelDisplay(1).SVolt = 3.3
+                   Window.OutputsMasterSlaveToolStripMenuItem.PerformClick()
+                   Dim SetupFile = Path.Combine(Ui.DataPath(), "saved.sup")
+                   Ui.ExpectFile(SetupFile)
+                   Window.SaveAsToolStripMenuItem.PerformClick()
+
+                   Ui.Expect(Of Layout)(Sub(d) d.RowCount = 1, DialogResult.OK)
+                   Ui.ExpectMessage(DialogResult.Yes)
+                   Window.LayoutToolStripMenuItem.PerformClick()
+                   Window.OutputsMasterSlaveToolStripMenuItem.PerformClick()
+                   Assert.Single(Ui.Cells(Window))
+
+                   Ui.ExpectFile(SetupFile)
+                   Window.LoadFromFileToolStripMenuItem.PerformClick()
+                   Dim Loaded = Ui.Cells(Window)
+                   Assert.Equal(2, Loaded.Count)
+                   Assert.Equal(NGM2, Loaded(1).ResourceString)
+                   Assert.Equal(3.3, Loaded(1).ChannelDisplay(1).SVolt)
+                   Assert.True(Window.OutputsMasterSlaveToolStripMenuItem.Checked)
+               End Sub)
+    End Sub
+
+    <Fact>
+    Sub SettingsFileWithoutHeaderIsRefusedAndAShortOneAsksForTheLayout()
+        Ui.Run(Sub()
+                   Ui.ExpectMessage(DialogResult.OK)
+                   Ui.Expect(Of Layout)(Sub(d) Assert.Equal(2, d.ColumnCount), DialogResult.OK)
+                   Ui.StartMain("SOMETHING_ELSE" & vbCrLf & Grid(1, 1, {NGM1}))
+                   Assert.Contains("Invalid settings file", Ui.Messages.Single())
+                   Ui.CloseMain()
+
+                   Dim Short1 = Grid(1, 1, {NGM1})
+                   Ui.Expect(Of Layout)(Sub(d) Assert.Equal(1, d.ColumnCount), DialogResult.OK)
+                   Dim Window = Ui.StartMain(Short1.Substring(0, Short1.IndexOf("3.8")))
+                   Assert.Single(Ui.Cells(Window))
+               End Sub)
+    End Sub
+
+    <Fact>
+    Sub ViewItemsSwitchEveryCell()
+        Ui.Run(Sub()
+                   Dim Window = Ui.StartMain(Grid(1, 2, {NGM1}))
+                   Dim Connected = Ui.Cell(Window, 0), Empty1 = Ui.Cell(Window, 1)
+                   Window.ShowChannelsToolStripMenuItem.PerformClick()
+                   Assert.True(Connected.ChannelDisplay(0).Visible AndAlso Connected.ChannelDisplay(1).Visible)
+                   Assert.False(Connected.ConfigTabControl.Visible)
+                   Assert.False(Empty1.ChannelDisplay(0).Visible)
+                   Window.ShowOutputControlToolStripMenuItem.PerformClick()
+                   Assert.True(Connected.ConfigTabControl.Visible)
+                   Assert.False(Connected.ChannelDisplay(0).Visible)
+                   Assert.Equal(0, Empty1.SelectedConfigTab)
+                   Window.ShowRemoteConfigurationToolStripMenuItem.PerformClick()
+                   Assert.Equal(1, Empty1.SelectedConfigTab)
+                   Window.ShowToolStripMenuItem.PerformClick()
+                   Assert.Equal(2, Connected.SelectedConfigTab)
+               End Sub)
+    End Sub
+
+    <Fact>
+    Sub OpenWorkingFolderStartsExplorerWithTheDataFolder()
+        Ui.Run(Sub()
+                   Dim Bin = Path.Combine(Path.GetTempPath(), "multingx-tests", Guid.NewGuid().ToString("N"))
+                   Directory.CreateDirectory(Bin)
+                   Dim Record = Path.Combine(Bin, "argument.txt")
+                   File.WriteAllText(Path.Combine(Bin, "explorer.exe"), "#!/bin/sh" & vbLf & "printf '%s' ""$1"" > " & Record & vbLf)
+                   Process.Start("chmod", "+x " & Path.Combine(Bin, "explorer.exe")).WaitForExit()
+                   Dim OldPath = Environment.GetEnvironmentVariable("PATH")
+                   Environment.SetEnvironmentVariable("PATH", Bin & ":" & OldPath)
+                   Try
+                       Dim Window = Ui.StartMain(Grid(1, 1, {}))
+                       Window.OpenWorkingFolderToolStripMenuItem.PerformClick()
+                       Dim Waited = 0
+                       While Not File.Exists(Record) AndAlso Waited < 5000
+                           Ui.Pump(100)
+                           Waited += 100
+                       End While
+                       Assert.Equal(DataFolder, File.ReadAllText(Record))
+                   Finally
+                       Environment.SetEnvironmentVariable("PATH", OldPath)
+                   End Try
                End Sub)
     End Sub
 

@@ -25,8 +25,11 @@ Public Module Ui
         Worker.IsBackground = True
         Worker.SetApartmentState(ApartmentState.STA)
         Worker.Start()
-        Environment.SetEnvironmentVariable("VISA_SIM_INSTRUMENTS", Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "instruments.txt"))
+        ' The stand-in VISA library reads its instrument list with the C library's getenv.
+        setenv("VISA_SIM_INSTRUMENTS", Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "instruments.txt"), 1)
     End Sub
+
+    Private Declare Function setenv Lib "libc" (Name As String, Value As String, Overwrite As Integer) As Integer
 
     ''' <summary>
     ''' Runs Body on the UI thread with a new, empty data folder, and closes the program's main
@@ -45,12 +48,15 @@ Public Module Ui
                              Expected.Clear()
                              Messages.Clear()
                              NewDataFolder()
+                             For Each Descriptor In Instruments.All
+                                 Ask(Descriptor, "*RST")
+                             Next
                              Body()
                              Assert.Empty(Expected)
                          Catch ex As Exception
                              Failure = ex
                          Finally
-                             Multi_NGx.My.MyProject.Forms.Main = Nothing
+                             CloseMain()
                              Done.Set()
                          End Try
                      End Sub)
@@ -171,6 +177,20 @@ Public Module Ui
         Pump(100)
         Return Window
     End Function
+
+    ''' <summary>
+    ''' Closes the main window as the user does (which saves the settings) and drops it. The shared
+    ''' scanning notice of M_NG_Global, which lives inside it, is kept for the next window.
+    ''' </summary>
+    Public Sub CloseMain()
+        Dim Window As Main = Multi_NGx.My.MyProject.Forms.m_Main
+        If Window Is Nothing Then Exit Sub
+        For Each Notice In Window.Controls.OfType(Of Announcement)().ToList()
+            Window.Controls.Remove(Notice)
+        Next
+        Window.Close()
+        Multi_NGx.My.MyProject.Forms.Main = Nothing
+    End Sub
 
     ''' <summary>
     ''' The grid cell with the given index (row by row, from 0), found by its channel numbers.
