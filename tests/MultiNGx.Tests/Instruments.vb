@@ -20,7 +20,7 @@ Public Module Instruments
         Assert.True(OpenVISA(Connection, Descriptor))
         For Each Message In Messages
             VISAWrite(Connection, Message)
-            If Message.EndsWith("?") Then VISARead(Connection, Reply)
+            If Message.Contains("?") Then VISARead(Connection, Reply)
         Next
         VISAClose(Connection)
         Return Reply

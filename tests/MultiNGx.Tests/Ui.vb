@@ -14,6 +14,7 @@ Public Module Ui
     Private ReadOnly Work As New BlockingCollection(Of Action)
     Private ReadOnly Expected As New Queue(Of Func(Of Form, Boolean))
     Public ReadOnly Messages As New List(Of String)
+    Private ReadOnly Answered As New List(Of Form)
     Private AnswerTimer As Windows.Forms.Timer
 
     Sub New()
@@ -60,7 +61,7 @@ Public Module Ui
                              Done.Set()
                          End Try
                      End Sub)
-            If Not Done.Wait(180000) Then Throw New TimeoutException("UI thread did not finish")
+            If Not Done.Wait(60000) Then Throw New TimeoutException("UI thread did not finish")
         End Using
         If Failure IsNot Nothing Then Runtime.ExceptionServices.ExceptionDispatchInfo.Capture(Failure).Throw()
     End Sub
@@ -138,11 +139,20 @@ Public Module Ui
     End Function
 
     Private Sub AnswerDialogs(sender As Object, e As EventArgs)
+        ' A dialog that was answered may still show until its loop ends, so only an expected
+        ' dialog answers it again (Mono shows its file dialog again as the same, still visible
+        ' form).
+        Answered.RemoveAll(Function(f) Not f.Visible)
         For Each f As Form In Application.OpenForms.Cast(Of Form)().ToList()
-            If Not (f.Visible AndAlso f.Modal) OrElse f.DialogResult <> DialogResult.None Then Continue For
+            If Not (f.Visible AndAlso f.Modal) Then Continue For
             If Expected.Count > 0 AndAlso Expected.Peek()(f) Then
                 Expected.Dequeue()
-            ElseIf IsMessageBox(f) Then
+                Answered.Add(f)
+                Continue For
+            End If
+            If Answered.Contains(f) Then Continue For
+            Answered.Add(f)
+            If IsMessageBox(f) Then
                 Messages.Add(MessageText(f))
                 f.DialogResult = DialogResult.OK
             Else
