@@ -240,3 +240,14 @@ Public Module SettingsText
     End Function
 
 End Module
+
+Public Module Mouse
+
+    ''' <summary>
+    ''' A click on a control that has no PerformClick, such as a label.
+    ''' </summary>
+    Public Sub Click(Target As Control)
+        GetType(Control).GetMethod("OnClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(Target, {EventArgs.Empty})
+    End Sub
+
+End Module
