@@ -123,6 +123,16 @@ Public Class AllSuppliesTests
                    Ask(NGM1, "INST OUT1", "VOLT 3")
                    Ui.Pump(400)
                    Assert.Equal(5.0, Ch1.MVolt)
+
+                   ' Keys S and B start and stop the polling of a running update, wherever the
+                   ' focus is in the window.
+                   Window.DisplayTimer.Start()
+                   Type(Ui.Cell(Window, 0).OutputButton, "B"c)
+                   Ui.Pump(400)
+                   Assert.Equal(5.0, Ch1.MVolt)
+                   Type(Ui.Cell(Window, 0).OutputButton, "S"c)
+                   Ui.Pump(400)
+                   Assert.Equal(3.0, Ch1.MVolt)
                End Sub)
     End Sub
 

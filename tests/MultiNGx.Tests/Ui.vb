@@ -250,4 +250,13 @@ Public Module Mouse
         GetType(Control).GetMethod("OnClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(Target, {EventArgs.Empty})
     End Sub
 
+    ''' <summary>
+    ''' A typed character, delivered to the control that has the focus as Windows Forms delivers
+    ''' it (WM_CHAR through the control's key message processing).
+    ''' </summary>
+    Public Sub Type(Focused As Control, Key As Char)
+        Dim Message = Windows.Forms.Message.Create(Focused.Handle, &H102, New IntPtr(AscW(Key)), IntPtr.Zero)
+        GetType(Control).GetMethod("ProcessKeyMessage", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(Focused, {Message})
+    End Sub
+
 End Module
