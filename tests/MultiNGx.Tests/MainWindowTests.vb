@@ -54,13 +54,21 @@ Public Class MainWindowTests
     <Fact>
     Sub StartupConfigurationKeepsOkLeavesCancelAndActsAtTheNextStart()
         Ui.Run(Sub()
+                   Dim Record As String = Nothing
+                   Dim Launched = Ui.RecordingProgram("bms", Record)
                    Dim Window = Ui.StartMain(Grid(1, 1, {NGM1}))
                    Ui.Expect(Of StartupConfig)(Sub(d)
                                                    d.ConnectCheckBox.Checked = True
                                                    d.SetVoltageCheckBox.Checked = True
                                                    d.VoltageNumericUpDown.Value = 4.2D
+                                                   d.SetCurrentCheckBox.Checked = True
+                                                   d.CurrentNumericUpDown.Value = 0.5D
+                                                   d.LoadSetupCheckBox.Checked = True
                                                    d.SetOutputCheckBox.Checked = True
                                                    d.OutputOnRadioButton.Checked = True
+                                                   d.StartUpdateCheckBox.Checked = True
+                                                   d.LaunchBMSCheckBox.Checked = True
+                                                   d.BMSPathTextBox.Text = Launched
                                                End Sub, DialogResult.OK)
                    Window.StartupConfigurationToolStripMenuItem.PerformClick()
                    Ui.Expect(Of StartupConfig)(Sub(d)
@@ -77,7 +85,10 @@ Public Class MainWindowTests
                    Assert.True(Ui.Cell(Window, 0).IsConnected)
                    Assert.Equal(4.2, SetVoltage(NGM1, 1))
                    Assert.Equal(4.2, SetVoltage(NGM1, 2))
+                   Assert.Equal("0.5000", Ask(NGM1, "INST:NSEL 2", "CURR?"))
                    Assert.Equal("1", Ask(NGM1, "OUTP:GEN?"))
+                   Assert.True(Window.DisplayTimer.Enabled)
+                   Assert.True(Ui.WaitForFile(Record))
                End Sub)
     End Sub
 
@@ -146,21 +157,14 @@ Public Class MainWindowTests
     <Fact>
     Sub OpenWorkingFolderStartsExplorerWithTheDataFolder()
         Ui.Run(Sub()
-                   Dim Bin = Path.Combine(Path.GetTempPath(), "multingx-tests", Guid.NewGuid().ToString("N"))
-                   Directory.CreateDirectory(Bin)
-                   Dim Record = Path.Combine(Bin, "argument.txt")
-                   File.WriteAllText(Path.Combine(Bin, "explorer.exe"), "#!/bin/sh" & vbLf & "printf '%s' ""$1"" > " & Record & vbLf)
-                   Process.Start("chmod", "+x " & Path.Combine(Bin, "explorer.exe")).WaitForExit()
+                   Dim Record As String = Nothing
+                   Dim Explorer = Ui.RecordingProgram("explorer.exe", Record)
                    Dim OldPath = Environment.GetEnvironmentVariable("PATH")
-                   Environment.SetEnvironmentVariable("PATH", Bin & ":" & OldPath)
+                   Environment.SetEnvironmentVariable("PATH", Path.GetDirectoryName(Explorer) & ":" & OldPath)
                    Try
                        Dim Window = Ui.StartMain(Grid(1, 1, {}))
                        Window.OpenWorkingFolderToolStripMenuItem.PerformClick()
-                       Dim Waited = 0
-                       While Not File.Exists(Record) AndAlso Waited < 5000
-                           Ui.Pump(100)
-                           Waited += 100
-                       End While
+                       Assert.True(Ui.WaitForFile(Record))
                        Assert.Equal(DataFolder, File.ReadAllText(Record))
                    Finally
                        Environment.SetEnvironmentVariable("PATH", OldPath)

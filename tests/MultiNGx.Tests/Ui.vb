@@ -174,6 +174,31 @@ Public Module Ui
     End Sub
 
     ''' <summary>
+    ''' Makes an executable script Program in a new folder that writes its first argument to the
+    ''' file Record beside it; returns the script's path.
+    ''' </summary>
+    Public Function RecordingProgram(Program As String, ByRef Record As String) As String
+        Dim Folder = Path.Combine(Path.GetTempPath(), "multingx-tests", Guid.NewGuid().ToString("N"))
+        Directory.CreateDirectory(Folder)
+        Record = Path.Combine(Folder, "record.txt")
+        Dim Script = Path.Combine(Folder, Program)
+        File.WriteAllText(Script, "#!/bin/sh" & vbLf & "printf '%s' ""$1"" > " & Record & vbLf)
+        Process.Start("chmod", "+x " & Script).WaitForExit()
+        Return Script
+    End Function
+
+    ''' <summary>
+    ''' Pumps window messages until the file exists, five seconds at most.
+    ''' </summary>
+    Public Function WaitForFile(Name As String) As Boolean
+        Dim Start As Integer = Environment.TickCount
+        While Not File.Exists(Name) AndAlso Environment.TickCount - Start < 5000
+            Pump(100)
+        End While
+        Return File.Exists(Name)
+    End Function
+
+    ''' <summary>
     ''' Starts the program's main window as the program does, with Settings (if given) as the
     ''' settings file in its data folder.
     ''' </summary>
