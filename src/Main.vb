@@ -1082,9 +1082,8 @@ Public Class Main
         If Layout.ShowDialog() = Windows.Forms.DialogResult.OK Then
             If MessageBox.Show("Delete and re-initialize all power supply controls?",
                                Me.Text, MessageBoxButtons.YesNo) = Windows.Forms.DialogResult.Yes Then
-                ' The old cells are disposed before the counts change. SetCellNumbers then uses
-                ' the new counts.
-                KillPowerSupplies()
+                ' InitiatePowerSupplies disposes the old cells. SetCellNumbers then uses the new
+                ' counts.
                 ColumnCount = Layout.ColumnCount
                 RowCount = Layout.RowCount
                 InitiatePowerSupplies(ColumnCount, RowCount)

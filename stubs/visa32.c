@@ -263,7 +263,8 @@ static int kept_setting(Inst *in, const char *header, const char *param, int que
     }
     comma = strchr(param, ',');
     snprintf(arg, sizeof arg, "%.*s", comma ? (int)(comma - param) : query ? 31 : 0, param);
-    snprintf(key, sizeof key, "%d/%d/%s", k, k >= 11 ? in->cur : 0, arg);
+    /* The OUTPut:TRIGger settings are kept for each channel. */
+    snprintf(key, sizeof key, "%d/%d/%s", k, !strncmp(KEPT[k], "OUTPut", 6) ? in->cur : 0, arg);
     for (i = 0; i < in->nkept && strcmp(in->keptkey[i], key); i++)
         ;
     if (query) {
@@ -283,7 +284,7 @@ static void execute(Inst *in, char *msg)
 {
     char *header, *param, *end;
     double value;
-    int query, on, c = in->cur, k;
+    int query, on, c = in->cur, k, general = 0, state = 0, voltage;
     while (isspace((unsigned char)*msg))
         msg++;
     end = msg + strlen(msg);
@@ -346,12 +347,10 @@ static void execute(Inst *in, char *msg)
             reply(in, "%.4f", in->curr[c]);
         else if (parse_number(in, param, 0, 6, &value))
             in->curr[c] = value;
-    } else if (header_match("OUTPut:GENeral", header) || header_match("OUTPut:SELect", header) ||
-               header_match("OUTPut[:STATe]", header)) {
+    } else if ((general = header_match("OUTPut:GENeral", header)) || header_match("OUTPut:SELect", header) ||
+               (state = header_match("OUTPut[:STATe]", header))) {
         /* OUTPut is the output of a one-channel unit, and the selected channel of a two-channel
          * one; a channel delivers power while it is selected and the general output is on. */
-        int general = header_match("OUTPut:GENeral", header);
-        int state = !general && !header_match("OUTPut:SELect", header);
         if (query)
             reply(in, "%.0f", general ? in->gen : state ? in->gen && in->sel[c] : in->sel[c]);
         else if (!parse_bool(param, &on))
@@ -363,12 +362,12 @@ static void execute(Inst *in, char *msg)
             if (state && in->channels == 1)
                 in->gen = on;
         }
-    } else if (query && (header_match("MEASure[:SCALar]:VOLTage[:DC]", header) ||
+    } else if (query && ((voltage = header_match("MEASure[:SCALar]:VOLTage[:DC]", header)) ||
                          header_match("MEASure[:SCALar]:CURRent[:DC]", header))) {
         double v = 0;
         if (in->gen && in->sel[c])
             v = in->volt[c] < in->curr[c] * LOAD_OHM[c] ? in->volt[c] : in->curr[c] * LOAD_OHM[c];
-        reply(in, "%.4f", header_match("MEASure[:SCALar]:VOLTage[:DC]", header) ? v : v / LOAD_OHM[c]);
+        reply(in, "%.4f", voltage ? v : v / LOAD_OHM[c]);
     } else if (!kept_setting(in, header, param, query)) {
         error(in, -113);
     }

@@ -48,7 +48,8 @@ Public Module Ui
                              End If
                              Expected.Clear()
                              Messages.Clear()
-                             NewDataFolder()
+                             ' The application data folder, and so the program's data folder, is new.
+                             Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", ScratchFolder())
                              For Each Descriptor In Instruments.All
                                  Ask(Descriptor, "*RST")
                              Next
@@ -67,14 +68,12 @@ Public Module Ui
     End Sub
 
     ''' <summary>
-    ''' Points the application data folder at a new scratch folder and returns the program's data
-    ''' folder inside it (which does not exist yet).
+    ''' A new, empty folder under the temporary folder.
     ''' </summary>
-    Public Function NewDataFolder() As String
-        Dim Scratch As String = Path.Combine(Path.GetTempPath(), "multingx-tests", Guid.NewGuid().ToString("N"))
-        Directory.CreateDirectory(Scratch)
-        Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", Scratch)
-        Return DataPath()
+    Private Function ScratchFolder() As String
+        Dim Folder As String = Path.Combine(Path.GetTempPath(), "multingx-tests", Guid.NewGuid().ToString("N"))
+        Directory.CreateDirectory(Folder)
+        Return Folder
     End Function
 
     Public Function DataPath() As String
@@ -178,8 +177,7 @@ Public Module Ui
     ''' file Record beside it; returns the script's path.
     ''' </summary>
     Public Function RecordingProgram(Program As String, ByRef Record As String) As String
-        Dim Folder = Path.Combine(Path.GetTempPath(), "multingx-tests", Guid.NewGuid().ToString("N"))
-        Directory.CreateDirectory(Folder)
+        Dim Folder = ScratchFolder()
         Record = Path.Combine(Folder, "record.txt")
         Dim Script = Path.Combine(Folder, Program)
         File.WriteAllText(Script, "#!/bin/sh" & vbLf & "printf '%s' ""$1"" > " & Record & vbLf)
@@ -249,18 +247,18 @@ Public Module SettingsText
     ''' The lines after the cells: no shared resources, then the flags and start actions in the
     ''' order SaveSettings writes them (Outputs Digital I/O Synchronization first, BMS path last).
     ''' </summary>
-    Public Const NoStartActions As String = "0|0|0|0|0|0|0||0|3.8|0|1|0|0|0|1|0|"
+    Private Const NoStartActions As String = "0|0|0|0|0|0|0||0|3.8|0|1|0|0|0|1|0|"
 
     ''' <summary>
     ''' A grid of Columns x Rows two-channel cells, cell i with resource Resources(i) (or none),
-    ''' 5 V and 1 A set on each channel, showing its channels.
+    ''' 5 V and 1 A set on each channel, showing its channels, and no start actions.
     ''' </summary>
-    Public Function Grid(Columns As Integer, Rows As Integer, Resources As String(), Optional Tail As String = NoStartActions) As String
+    Public Function Grid(Columns As Integer, Rows As Integer, Resources As String()) As String
         Dim Lines As New List(Of String) From {"RS_MultiNGx_SETUP", Columns.ToString, Rows.ToString}
         For i As Integer = 0 To Columns * Rows - 1
             Lines.AddRange({"0", If(i < Resources.Length, Resources(i), ""), "2", "5", "1", "5", "1", "1", "0"})
         Next
-        Lines.AddRange(Tail.Split("|"c))
+        Lines.AddRange(NoStartActions.Split("|"c))
         Return String.Join(vbCrLf, Lines) & vbCrLf
     End Function
 
