@@ -364,10 +364,12 @@ static void execute(Inst *in, char *msg)
         }
     } else if (query && ((voltage = header_match("MEASure[:SCALar]:VOLTage[:DC]", header)) ||
                          header_match("MEASure[:SCALar]:CURRent[:DC]", header))) {
-        double v = 0;
+        /* A channel that delivers no power has nothing to measure and answers NAN. */
+        double v = in->volt[c] < in->curr[c] * LOAD_OHM[c] ? in->volt[c] : in->curr[c] * LOAD_OHM[c];
         if (in->gen && in->sel[c])
-            v = in->volt[c] < in->curr[c] * LOAD_OHM[c] ? in->volt[c] : in->curr[c] * LOAD_OHM[c];
-        reply(in, "%.4f", voltage ? v : v / LOAD_OHM[c]);
+            reply(in, "%.4f", voltage ? v : v / LOAD_OHM[c]);
+        else
+            reply_text(in, "NAN");
     } else if (!kept_setting(in, header, param, query)) {
         error(in, -113);
     }

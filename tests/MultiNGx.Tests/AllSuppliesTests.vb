@@ -120,7 +120,7 @@ Public Class AllSuppliesTests
                    Assert.Equal("CC", Ch2.ModeLabel.Text)
 
                    Window.StopUpdateToolStripMenuItem.PerformClick()
-                   Ask(NGM1, "INST OUT1", "VOLT 3")
+                   Ask(NGM1, "INST OUT1", "VOLT 3", "INST OUT2", "OUTP:SEL OFF")
                    Ui.Pump(400)
                    Assert.Equal(5.0, Ch1.MVolt)
 
@@ -133,6 +133,8 @@ Public Class AllSuppliesTests
                    Type(Ui.Cell(Window, 0).OutputButton, "S"c)
                    Ui.Pump(400)
                    Assert.Equal(3.0, Ch1.MVolt)
+                   ' A channel whose output is off answers NAN and shows Off.
+                   Assert.Equal("Off", Ch2.ModeLabel.Text)
                End Sub)
     End Sub
 
