@@ -135,6 +135,15 @@ Public Class AllSuppliesTests
                    Assert.Equal(3.0, Ch1.MVolt)
                    ' A channel whose output is off answers NAN and shows Off.
                    Assert.Equal("Off", Ch2.ModeLabel.Text)
+
+                   ' Monitor Output State polls the general output too; unchecked, the button keeps its colour.
+                   Ask(NGM1, "OUTP:GEN OFF")
+                   Ui.Pump(400)
+                   Assert.Equal(Color.LightGray, Ui.Cell(Window, 0).OutputButton.BackColor)
+                   Window.MonitorOutputStateToolStripMenuItem.PerformClick()
+                   Ask(NGM1, "OUTP:GEN ON")
+                   Ui.Pump(400)
+                   Assert.Equal(Color.LightGray, Ui.Cell(Window, 0).OutputButton.BackColor)
                End Sub)
     End Sub
 
