@@ -37,6 +37,7 @@ typedef struct {
     int errq[16], nerr;
     char out[4096];
     size_t outlen, outpos;
+    char line[1024];             /* what a serial link has brought of the next message */
     char keptkey[MAXKEPT][48], keptval[MAXKEPT][32];
     int nkept;
 } Inst;
@@ -478,14 +479,20 @@ int viWrite(int vi, const unsigned char *buf, int count, int *retCount)
     if (!s)
         return VI_ERROR_INV_OBJECT;
     in = &inst[s->inst];
+    *retCount = count;
+    snprintf(msg, sizeof msg, "%s%.*s", in->line, count, (const char *)buf);
+    in->line[0] = 0;
+    /* A serial link has no END signal: the instrument takes a message only at its line feed. */
+    if (!strncasecmp(in->rsrc, "ASRL", 4) && !strchr(msg, '\n')) {
+        snprintf(in->line, sizeof in->line, "%s", msg);
+        return VI_SUCCESS;
+    }
     /* A new message while a reply is unread discards the reply. */
     if (in->outpos < in->outlen) {
         in->outlen = in->outpos = 0;
         error(in, -410);
     }
-    snprintf(msg, sizeof msg, "%.*s", count, (const char *)buf);
     execute(in, msg);
-    *retCount = count;
     return VI_SUCCESS;
 }
 

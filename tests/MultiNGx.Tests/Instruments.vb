@@ -9,6 +9,10 @@ Public Module Instruments
     Public Const NGL As String = "GPIB0::7::INSTR"
     Public Const LongOptions As String = "USB0::0x1234::0x5678::200005::INSTR"
     Public Const NGLWithDIO As String = "GPIB0::8::INSTR"
+    ''' <summary>
+    ''' On a serial link, which has no END signal: it takes a message only at its line feed.
+    ''' </summary>
+    Public Const SerialNGL As String = "ASRL1::INSTR"
     Public ReadOnly All As String() = {NGM1, NGM2, NGL, LongOptions, NGLWithDIO}
 
     ''' <summary>
@@ -19,7 +23,7 @@ Public Module Instruments
         Dim Reply As String = ""
         Assert.True(OpenVISA(Connection, Descriptor))
         For Each Message In Messages
-            VISAWrite(Connection, Message)
+            VISAWrite(Connection, Message & vbLf)
             If Message.Contains("?") Then VISARead(Connection, Reply)
         Next
         VISAClose(Connection)
