@@ -657,7 +657,7 @@ Public Class M_NG_Global
 
         Try
             If Instr.IsOpen Then
-                VISAWrite(Instr, "SYST:ERR?")
+                VISAWrite(Instr, "SYST:ERR?" & vbLf)
                 If Instr.Status = 0 Then
 
                     VISARead(Instr, MSG)
@@ -710,11 +710,11 @@ Public Class M_NG_Global
         Try
             If Instr.IsOpen Then
                 ' Each SYST:ERR? removes one entry from the queue. The loop has no count limit and
-                ' ends only on a reply beginning with "0".
+                ' ends on a reply whose error number is 0, such as "0" or "+0", or on no reply.
                 Do
-                    VISAWrite(Instr, "SYST:ERR?")
+                    VISAWrite(Instr, "SYST:ERR?" & vbLf)
                     VISARead(Instr, MSG)
-                Loop Until MSG.StartsWith("0")
+                Loop Until Val(MSG) = 0
 
 
             Else

@@ -213,8 +213,8 @@ Public Class PSupply
       ' The VISA connection is open.
       Dim i As Integer
       ' Instrument channels are numbered from 1, so Chan 0 selects "INSTrument:NSELect 1".
-      i = VISAWrite(_NGM, "INSTrument:NSELect " & (Chan + 1).ToString)
-      i = VISAWrite(_NGM, "MEASure:VOLTage?")
+      i = VISAWrite(_NGM, "INSTrument:NSELect " & (Chan + 1).ToString & vbLf)
+      i = VISAWrite(_NGM, "MEASure:VOLTage?" & vbLf)
     Else
       MessageBox.Show("Could not open connection to " & _NGM.Description & " " & _NGM.IDString & vbCrLf &
         "Check connection and resource string!", Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
@@ -227,8 +227,8 @@ Public Class PSupply
     If _NGM.IsOpen OrElse OpenVISA(_NGM, NGMResourceComboBox.Text, 1000) Then
       ' The VISA connection is open.
       Dim i As Integer
-      i = VISAWrite(_NGM, "INSTrument:NSELect " & (Chan + 1).ToString)
-      i = VISAWrite(_NGM, "MEASure:CURRent?")
+      i = VISAWrite(_NGM, "INSTrument:NSELect " & (Chan + 1).ToString & vbLf)
+      i = VISAWrite(_NGM, "MEASure:CURRent?" & vbLf)
     Else
       MessageBox.Show("Could not open connection to " & _NGM.Description & " " & _NGM.IDString & vbCrLf &
         "Check connection and resource string!", Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
@@ -241,7 +241,7 @@ Public Class PSupply
     If _NGM.IsOpen OrElse OpenVISA(_NGM, NGMResourceComboBox.Text, 1000) Then
       ' The VISA connection is open.
       Dim i As Integer
-      i = VISAWrite(_NGM, "OUTP:GEN?")
+      i = VISAWrite(_NGM, "OUTP:GEN?" & vbLf)
     Else
       MessageBox.Show("Could not open connection to " & _NGM.Description & " " & _NGM.IDString & vbCrLf &
         "Check connection and resource string!", Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
@@ -254,8 +254,8 @@ Public Class PSupply
     If _NGM.IsOpen OrElse OpenVISA(_NGM, NGMResourceComboBox.Text, 1000) Then
       ' The VISA connection is open.
       Dim i As Integer
-      i = VISAWrite(_NGM, "INSTrument:NSELect " & (Chan + 1).ToString)
-      i = VISAWrite(_NGM, "OUTP:SEL?")
+      i = VISAWrite(_NGM, "INSTrument:NSELect " & (Chan + 1).ToString & vbLf)
+      i = VISAWrite(_NGM, "OUTP:SEL?" & vbLf)
     Else
       MessageBox.Show("Could not open connection to " & _NGM.Description & " " & _NGM.IDString & vbCrLf &
         "Check connection and resource string!", Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
@@ -701,7 +701,7 @@ close1:
     Try
       If _NGM.IsOpen OrElse OpenVISA(_NGM, NGMResourceComboBox.Text, 1000) Then
         ' The VISA connection is open.
-        f = VISAWrite(_NGM, Cmd)
+        f = VISAWrite(_NGM, Cmd & vbLf)
       Else
         MessageBox.Show("Could not open connection to " & _NGM.Description & " " & _NGM.IDString & vbCrLf &
           "Check connection and resource string!", Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
@@ -722,7 +722,7 @@ close1:
     Try
       If _NGM.IsOpen OrElse OpenVISA(_NGM, NGMResourceComboBox.Text, 1000) Then
         ' The VISA connection is open.
-        i = VISAWrite(_NGM, Cmd)
+        i = VISAWrite(_NGM, Cmd & vbLf)
         i = VISARead(_NGM, Response)
       Else
         MessageBox.Show("Could not open connection to " & _NGM.Description & " " & _NGM.IDString & vbCrLf &

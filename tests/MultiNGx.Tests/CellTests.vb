@@ -65,7 +65,7 @@ Public Class CellTests
     <Fact>
     Sub ControlTabAndContextMenu()
         Ui.Run(Sub()
-                   Dim Window = Ui.StartMain(Grid(1, 1, {NGM1}))
+                   Dim Window = Ui.StartMain(Grid(1, 2, {NGM1, SerialNGL}))
                    Window.ConnectAllAvailableNGxToolStripMenuItem.PerformClick()
                    Window.ShowToolStripMenuItem.PerformClick()
                    Dim Cell = Ui.Cell(Window, 0)
@@ -82,6 +82,12 @@ Public Class CellTests
                    Assert.Equal("-113,""Undefined header""", Cell.NGMResponseTextBox.Text)
                    Cell.NGMQueryErrorButton.PerformClick()
                    Assert.StartsWith("0,", Cell.NGMResponseTextBox.Text)
+                   Dim Serial1 = Ui.Cell(Window, 1)
+                   Serial1.NGMCommandTextBox.Text = "VOLT 2.5"
+                   Serial1.NGMSndCommandButton.PerformClick()
+                   Serial1.NGMCommandTextBox.Text = "VOLT?"
+                   Serial1.NGMSndQueryButton.PerformClick()
+                   Assert.Equal("2.5000", Serial1.NGMResponseTextBox.Text)
 
                    Dim Script = Path.Combine(Ui.DataPath(), "cell.scpi")
                    File.WriteAllLines(Script, {"INST OUT1", "VOLT 2.25"})
