@@ -531,7 +531,7 @@ Public Class M_NG_Global
             If Instr.IsOpen Then
 
                 Do
-                    Instr.Status = viRead(Instr.InstrumentHandle, Buffer, BytesToRead - 1, RetCount)
+                    Instr.Status = viRead(Instr.InstrumentHandle, Buffer, BytesToRead, RetCount)
                     If RetCount = 0 Then
 
                     End If
@@ -541,9 +541,9 @@ Public Class M_NG_Global
                 ' With nothing received RetCount is 0, and Buffer becomes an empty array.
                 ReDim Preserve Buffer(RetCount - 1)
 
-                ' A read stopped by the byte count returns VI_SUCCESS_MAX_CNT, so this gives False
-                ' even though Buffer holds the data.
-                Return Instr.Status = VI_SUCCESS
+                ' A read stopped by the byte count returns VI_SUCCESS_MAX_CNT, and Buffer holds the
+                ' data then too.
+                Return (Instr.Status = VI_SUCCESS) Or (Instr.Status = VI_SUCCESS_MAX_CNT)
             Else
                 MessageBox.Show("No connection open", "VISAByteRead", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
                 Return False
@@ -622,15 +622,16 @@ Public Class M_NG_Global
                 ' The block data goes straight into the Destination file, not through memory.
                 ' BytesToRead stays 0 when the reply did not start with "#".
                 Instr.Status = viReadToFile(Instr.InstrumentHandle, Destination, BytesToRead, BytesRead)
+                ' The transfer's status decides the result, not the terminator read's.
+                Dim TransferStatus As Integer = Instr.Status
                 VISARead(Instr, 1, MSG) 'read terminating char
-                If (Not (Instr.Status = VI_SUCCESS_TERM_CHAR)) And (Not (Instr.Status = VI_SUCCESS)) And (Not (Instr.Status = VI_SUCCESS_MAX_CNT)) Then
+                If (Not (TransferStatus = VI_SUCCESS_TERM_CHAR)) And (Not (TransferStatus = VI_SUCCESS)) And (Not (TransferStatus = VI_SUCCESS_MAX_CNT)) Then
 
                     Return False
                 Else
                     If Instr.ResourceString.StartsWith("ASRL") Then
-                        ' The termination-character end condition comes back only on this success
-                        ' path. The early returns and the exception path leave VI_ASRL_END_NONE
-                        ' set.
+                        ' The termination-character end condition comes back here, and on the
+                        ' early returns and the exception path in Finally.
                         Instr.Status = viSetAttribute(Instr.InstrumentHandle, VI_ATTR_ASRL_END_IN, VI_ASRL_END_TERMCHAR)
                         If Instr.Status <> 0 Then
                             Throw New AbortException(Instr.Description & " VISA Error" & vbCrLf & VISAStatusText(Instr))
@@ -647,6 +648,8 @@ Public Class M_NG_Global
         Catch ex As Exception
             MessageBox.Show("Receive error", "VISAReceive", MessageBoxButtons.OK, MessageBoxIcon.Error)
             Return False
+        Finally
+            If Instr.IsOpen AndAlso Instr.ResourceString.StartsWith("ASRL") Then viSetAttribute(Instr.InstrumentHandle, VI_ATTR_ASRL_END_IN, VI_ASRL_END_TERMCHAR)
         End Try
 
 
@@ -859,8 +862,8 @@ Public Class M_NG_Global
                             ' becomes the Ident entry.
                             If sa.Length > 4 Then Delay(500)
                             VISARead(Instr, Ident(Ident.Length - 1))
-                            VISAClose(Instr)
                         End If
+                        VISAClose(Instr)
 
                     End If
                 End If
@@ -905,6 +908,7 @@ Public Class M_NG_Global
                 findVISASection(session, Instr, "USB", USBAddress, USBIdent)
 
             Else
+                AnnouncementBox.Hide()
                 Return False
             End If
             Instr.Status = viClose(session)

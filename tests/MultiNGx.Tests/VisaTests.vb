@@ -21,6 +21,28 @@ Public Class VisaTests
     End Sub
 
     <Fact>
+    Sub ByteReadTakesTheCountAndReceiveGivesTheTransferStatus()
+        Ui.Run(Sub()
+                   Dim Connection As New InstrumentConnection("bytes")
+                   Dim Buffer() As Byte = Nothing
+                   Assert.True(OpenVISA(Connection, NGM1))
+                   VISAWrite(Connection, "VOLT?")
+                   Assert.True(VISAByteRead(Connection, 4, Buffer))
+                   Assert.Equal("5.00", Text.Encoding.ASCII.GetString(Buffer))
+
+                   ' A kept text setting answers with the definite-length block "#15hello".
+                   Dim Folder = IO.Directory.CreateDirectory(Ui.DataPath()).FullName
+                   VISAWrite(Connection, "DIO:FAUL:SOUR #15hello")
+                   VISAWrite(Connection, "DIO:FAUL:SOUR?")
+                   Assert.True(VISAReceive(Connection, IO.Path.Combine(Folder, "received.bin")))
+                   Assert.Equal("hello", IO.File.ReadAllText(IO.Path.Combine(Folder, "received.bin")))
+                   VISAWrite(Connection, "DIO:FAUL:SOUR?")
+                   Assert.False(VISAReceive(Connection, IO.Path.Combine(Folder, "missing", "received.bin")))
+                   VISAClose(Connection)
+               End Sub)
+    End Sub
+
+    <Fact>
     Sub ConnectionReadsChannelsOptionsTypeAndSerialFromTheReplies()
         Ui.Run(Sub()
                    Dim TwoChannel As New InstrumentConnection("NGM"), OneChannel As New InstrumentConnection("NGL")
