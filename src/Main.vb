@@ -335,6 +335,7 @@ Public Class Main
 
                     InputValue = LineInput(1)
                     ResourceCount = CInt(Val(InputValue))
+                    NGM_Resources.Clear()
                     For Col = 0 To ResourceCount - 1
                         InputValue = LineInput(1)
                         NGM_Resources.Add(InputValue)
@@ -423,6 +424,8 @@ Public Class Main
         Dim Layout As Layout
         Dim BMS As Process
         Dim quote As Char = Chr(34)
+        Dim PSupply As PSupply
+        Dim Script() As String = {}
 
         ' CultureInfo("") is the invariant culture. Numbers written to the settings file then use
         ' '.', which matches what Val expects, whatever the Windows locale.
@@ -452,9 +455,22 @@ Public Class Main
         ' Connecting has to come first. The steps below act only on supplies whose IsConnected is
         ' True.
         If ConnectAtStart Then ConnectAllAvailable()
+        ' Preset all sends *RST, and Load Setup No. recalls that instrument setup (*RCL), to each
+        ' connected supply in the order of the dialog.
+        For Each PSupply In PowerSupply
+            If PSupply.IsConnected Then
+                If PresetAtStart Then PSupply.SendScript({"*RST"}) : PSupply.SetDisplays()
+                If LoadSetupAtStart Then PSupply.SendScript({"*RCL " & StartSetup.ToString})
+            End If
+        Next
         ' PrepareAllNGx switches all outputs off. The output-state step after it therefore decides
         ' the final state.
         If LoadSetupAtStart Then PrepareAllNGx()
+        If SendScriptAtStart AndAlso ReadScript(ScriptPath, Script) Then
+            For Each PSupply In PowerSupply
+                If PSupply.IsConnected Then PSupply.SendScript(Script) : PSupply.SetDisplays()
+            Next
+        End If
         If SetVoltageAtStart Then SetVoltageOnAll(StartVoltage)
         If SetCurrentAtStart Then SetCurrentOnAll(StartCurrent)
         If SetOutputStateAtStart Then
@@ -873,9 +889,12 @@ Public Class Main
 
             Catch ex As Exception
 
-                ' An error stops the timer but leaves Run True and the menu green. Start Update
+                ' An error is logged and stops the update as Stop Update does. Start Update
                 ' restarts polling.
+                ProgramLogging(ex.ToString)
                 Me.DisplayTimer.Stop()
+                MeasurementToolStripMenuItem.BackColor = System.Drawing.SystemColors.Control
+                Run = False
 
             End Try
 

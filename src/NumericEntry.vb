@@ -142,10 +142,10 @@ Public Class NumericEntry
                 UnitTextBox.Text = "V"
                 ' The number is not converted between units: 1500 entered as mV becomes MaxVolt
                 ' volts here, while 5 V stays 5 mV.
-                If ValueNumericUpDown.Value > 20 Then ValueNumericUpDown.Value = _MaxVolt
+                If ValueNumericUpDown.Value > _MaxVolt Then ValueNumericUpDown.Value = _MaxVolt
             Case 1    ' A
                 UnitTextBox.Text = "A"
-                If ValueNumericUpDown.Value > 6 Then ValueNumericUpDown.Value = _MaxAmp
+                If ValueNumericUpDown.Value > _MaxAmp Then ValueNumericUpDown.Value = _MaxAmp
         End Select
     End Sub
 
@@ -155,10 +155,10 @@ Public Class NumericEntry
                 UnitTextBox.Text = "mV"
                 ' 1000 * MaxVolt must not exceed 20000, and 1000 * MaxAmp must not exceed 6000, or
                 ' this assignment throws.
-                If ValueNumericUpDown.Value > 20000 Then ValueNumericUpDown.Value = 1000 * _MaxVolt
+                If ValueNumericUpDown.Value > 1000 * _MaxVolt Then ValueNumericUpDown.Value = 1000 * _MaxVolt
             Case 1    ' A
                 UnitTextBox.Text = "mA"
-                If ValueNumericUpDown.Value > 6000 Then ValueNumericUpDown.Value = 1000 * _MaxAmp
+                If ValueNumericUpDown.Value > 1000 * _MaxAmp Then ValueNumericUpDown.Value = 1000 * _MaxAmp
         End Select
     End Sub
 End Class

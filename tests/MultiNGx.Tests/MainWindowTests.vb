@@ -89,6 +89,24 @@ Public Class MainWindowTests
                    Assert.Equal("1", Ask(NGM1, "OUTP:GEN?"))
                    Assert.True(Window.DisplayTimer.Enabled)
                    Assert.True(Ui.WaitForFile(Record))
+
+                   ' Preset all, Load Setup No. and Send script act at the start as well.
+                   Ask(NGM1, "INST OUT1", "OUTP:SEL ON", "VOLT 7.5", "*SAV 3", "VOLT 1")
+                   Dim Commands = Path.Combine(Ui.DataPath(), "start.scpi")
+                   File.WriteAllLines(Commands, {"INST OUT2", "OUTP:SEL ON"})
+                   Ui.Expect(Of StartupConfig)(Sub(d)
+                                                   d.PresetCheckBox.Checked = True
+                                                   d.SetupNumericUpDown.Value = 3D
+                                                   d.ScriptCheckBox.Checked = True
+                                                   d.ScriptFileTextBox.Text = Commands
+                                                   d.SetVoltageCheckBox.Checked = False
+                                               End Sub, DialogResult.OK)
+                   Window.StartupConfigurationToolStripMenuItem.PerformClick()
+                   Ui.CloseMain()
+                   Window = Ui.StartMain()
+                   Assert.Equal(7.5, SetVoltage(NGM1, 1))
+                   Assert.Equal(7.5, Ui.Cell(Window, 0).ChannelDisplay(0).SVolt)
+                   Assert.Equal({"0", "1"}, {Ask(NGM1, "INST OUT1", "OUTP:SEL?"), Ask(NGM1, "INST OUT2", "OUTP:SEL?")})
                End Sub)
     End Sub
 
