@@ -1,7 +1,7 @@
 Public Class InstConn
 
     Private _GPIBAddresses() As String
-    Private _GBIBIdentStrings() As String
+    Private _GPIBIdentStrings() As String
 
     Private _TCPIPAddresses() As String
     Private _TCPIPIdentStrings() As String
@@ -102,22 +102,22 @@ Public Class InstConn
         End Set
     End Property
 
-    Public Property GBIBIdentStrings() As String()
+    Public Property GPIBIdentStrings() As String()
         Get
-            Return Me._GBIBIdentStrings
+            Return Me._GPIBIdentStrings
         End Get
         Set(ByVal value As String())
-            Me._GBIBIdentStrings = value
+            Me._GPIBIdentStrings = value
             Me.RadioButton1.Enabled = False
 
             ' Rows pair by index with GPIBAddresses, so GPIBAddresses and InstrumentDesc must be
             ' set first and hold at least as many entries as this array. Each matching description
             ' adds its own row.
-            For i As Integer = 0 To Me._GBIBIdentStrings.Length - 1
-                If Me.GPIBAddresses(i) <> Nothing And Me._GBIBIdentStrings(i) <> Nothing Then
+            For i As Integer = 0 To Me._GPIBIdentStrings.Length - 1
+                If Me.GPIBAddresses(i) <> Nothing And Me._GPIBIdentStrings(i) <> Nothing Then
                     For j As Integer = 0 To Me._InstrumentDesc.Length - 1
-                        If Me._GBIBIdentStrings(i).Contains(Me._InstrumentDesc(j)) Then
-                            Me.ComboBox1.Items.Add("GPIB0::" & Me.GPIBAddresses(i).ToString & ": " & Me._GBIBIdentStrings(i).ToString)
+                        If Me._GPIBIdentStrings(i).Contains(Me._InstrumentDesc(j)) Then
+                            Me.ComboBox1.Items.Add("GPIB0::" & Me.GPIBAddresses(i).ToString & ": " & Me._GPIBIdentStrings(i).ToString)
                             Me.RadioButton1.Enabled = True
                         End If
                     Next

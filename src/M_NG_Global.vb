@@ -1010,7 +1010,7 @@ Public Class M_NG_Global
 
             CI.InstrumentDesc = InstrumentDesc
             CI.GPIBAddresses = GPIBAddresses
-            CI.GBIBIdentStrings = GPIBIdentStrings
+            CI.GPIBIdentStrings = GPIBIdentStrings
             CI.TCPIPAddresses = TCPIPAddresses
             CI.TCPIPIdentStrings = TCPIPIdentStrings
             CI.USBAddresses = USBAddresses
