@@ -285,15 +285,15 @@ Public Class InstConn
 
     Public Property SelectedUSBAddress() As String
         Get
-            Dim _string As String = Me.ComboBox3.SelectedItem
-            Dim o() As String = _string.Split("|"c)
+            Dim Row As String = Me.ComboBox3.SelectedItem
+            Dim Parts() As String = Row.Split("|"c)
 
-            If o.Length > 1 Then
+            If Parts.Length > 1 Then
                 ' Drops the space written before the bar, e.g. "USB0::1::INSTR | X" gives
                 ' "USB0::1::INSTR". Rows added by hand have no bar and are returned whole.
-                Return o(0).Remove(o(0).Length - 1)
+                Return Parts(0).Remove(Parts(0).Length - 1)
             End If
-            Return o(0)
+            Return Parts(0)
         End Get
         Set(ByVal value As String)
             If Me.ComboBox3.Items.Count > 0 Then
@@ -372,8 +372,8 @@ Public Class InstConn
 
     Private Sub Button3_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button3.Click
         Dim Form2 As Form2 = New Form2()
-        Dim Form2WithName As Form2 = New Form2()
-        With Form2WithName
+        Dim AddressForm As Form2 = New Form2()
+        With AddressForm
             .Text = "enter IP address"
             .Textstring = ""
 
@@ -385,7 +385,7 @@ Public Class InstConn
             .Close()
             .Dispose()
         End With
-        Form2WithName = Nothing
+        AddressForm = Nothing
     End Sub
 
 

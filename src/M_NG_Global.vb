@@ -931,10 +931,10 @@ Public Class M_NG_Global
         Dim USBIdentStrings() As String = New String() {}
         Dim i, j As Integer
         Dim Found As Boolean
-        Dim GBB() As String = New String() {}
-        Dim GBBB() As String = New String() {}
-        Dim UB() As String = New String() {}
-        Dim UBB() As String = New String() {}
+        Dim KeptGPIBAddresses() As String = New String() {}
+        Dim KeptGPIBIdentStrings() As String = New String() {}
+        Dim KeptUSBAddresses() As String = New String() {}
+        Dim KeptUSBIdentStrings() As String = New String() {}
         Dim CI As New InstConn
         Instr.ResourceString = "Not found"
 
@@ -955,22 +955,22 @@ Public Class M_NG_Global
                         ' The copies are one element shorter, and removing the only entry leaves
                         ' zero-length arrays. Addresses and ident strings are rebuilt together so
                         ' their indexes still pair up.
-                        ReDim GBB((GPIBAddresses.Length - 2))
-                        ReDim GBBB((GPIBIdentStrings.Length - 2))
+                        ReDim KeptGPIBAddresses((GPIBAddresses.Length - 2))
+                        ReDim KeptGPIBIdentStrings((GPIBIdentStrings.Length - 2))
                         If k > 0 Then
                             For i = 0 To k - 1
-                                GBB(i) = GPIBAddresses(i)
-                                GBBB(i) = GPIBIdentStrings(i)
+                                KeptGPIBAddresses(i) = GPIBAddresses(i)
+                                KeptGPIBIdentStrings(i) = GPIBIdentStrings(i)
                             Next
                         End If
                         If k < GPIBAddresses.Length - 1 Then
                             For i = k To GPIBAddresses.Length - 2
-                                GBB(i) = GPIBAddresses(i + 1)
-                                GBBB(i) = GPIBIdentStrings(i + 1)
+                                KeptGPIBAddresses(i) = GPIBAddresses(i + 1)
+                                KeptGPIBIdentStrings(i) = GPIBIdentStrings(i + 1)
                             Next
                         End If
-                        GPIBAddresses = GBB
-                        GPIBIdentStrings = GBBB
+                        GPIBAddresses = KeptGPIBAddresses
+                        GPIBIdentStrings = KeptGPIBIdentStrings
                     Else
                         k = k + 1
                     End If
@@ -986,22 +986,22 @@ Public Class M_NG_Global
                         If USBIdentStrings(k).Contains(InstrumentDesc(j)) Then Found = True
                     Next
                     If Not Found Then
-                        ReDim UB((USBAddresses.Length - 2))
-                        ReDim UBB((USBIdentStrings.Length - 2))
+                        ReDim KeptUSBAddresses((USBAddresses.Length - 2))
+                        ReDim KeptUSBIdentStrings((USBIdentStrings.Length - 2))
                         If k > 0 Then
                             For i = 0 To k - 1
-                                UB(i) = USBAddresses(i)
-                                UBB(i) = USBIdentStrings(i)
+                                KeptUSBAddresses(i) = USBAddresses(i)
+                                KeptUSBIdentStrings(i) = USBIdentStrings(i)
                             Next
                         End If
                         If k < USBAddresses.Length - 1 Then
                             For i = k To USBAddresses.Length - 2
-                                UB(i) = USBAddresses(i + 1)
-                                UBB(i) = USBIdentStrings(i + 1)
+                                KeptUSBAddresses(i) = USBAddresses(i + 1)
+                                KeptUSBIdentStrings(i) = USBIdentStrings(i + 1)
                             Next
                         End If
-                        USBAddresses = UB
-                        USBIdentStrings = UBB
+                        USBAddresses = KeptUSBAddresses
+                        USBIdentStrings = KeptUSBIdentStrings
                     Else
                         k = k + 1
                     End If

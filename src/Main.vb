@@ -671,14 +671,14 @@ Public Class Main
     End Sub
 
     ''' <summary>
-    ''' Aborted is True while every connected supply has the option, and becomes False on the first
-    ''' one that lacks it. One message is shown per supply that lacks the option. Unconnected
+    ''' AllHaveOption is True while every connected supply has the option, and becomes False on the
+    ''' first one that lacks it. One message is shown per supply that lacks the option. Unconnected
     ''' supplies are not checked. With none connected, the result is True. An exception gives False.
     ''' </summary>
     Private Function IsOptionAvailableOnAll(Code As String) As Boolean
 
         Dim Available As Boolean = False
-        Dim Aborted As Boolean = True
+        Dim AllHaveOption As Boolean = True
 
         Dim PSupply As PSupply
 
@@ -690,12 +690,12 @@ Public Class Main
                         MessageBox.Show("Option " + Code + " missing on " + PSupply.InstrumentType +
                                         " SN " + PSupply.Serial + vbCrLf + "Preparation of instruments aborted.", "",
                                         MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
-                        Aborted = False
+                        AllHaveOption = False
                     End If
                 End If
             Next
 
-            Available = Aborted
+            Available = AllHaveOption
 
         Catch ex As Exception
 

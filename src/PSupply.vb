@@ -344,7 +344,7 @@ Public Class PSupply
     Dim i, c As Integer
     Dim Volts, Amps, SetVolts As Double
     Dim WasVisible As Boolean
-    Dim OutputOn As Boolean = False
+    Dim ChannelOutputOn As Boolean = False
 
     If _NGM.IsOpen OrElse OpenVISA(_NGM, NGMResourceComboBox.Text, 200) Then
       ' The VISA connection is open.
@@ -364,7 +364,7 @@ Public Class PSupply
         i = SCPIWrite(_NGM, "INSTrument:NSELect " & (c + 1).ToString)
         ' The reply is compared case-sensitively here, so only "ON" or "1" counts as on.
         i = SCPIQuery(_NGM, "OUTPut?", s)
-        OutputOn = (s = "ON") Or (s = "1")
+        ChannelOutputOn = (s = "ON") Or (s = "1")
         i = SCPIQuery(_NGM, "SOURce:VOLTage?", s)
         SetVolts = Val(s)
         ChDisplay(c).SVolt = SetVolts
@@ -373,7 +373,7 @@ Public Class PSupply
         ChDisplay(c).SAmp = Amps
 
         ' A channel whose output is off keeps its previous measured values and is only marked Off.
-        If OutputOn Then
+        If ChannelOutputOn Then
           i = SCPIQuery(_NGM, "MEASure:VOLTage?", s)
           Volts = Val(s)
           ChDisplay(c).MVolt = Volts
@@ -839,7 +839,7 @@ close1:
 
   Private Sub SetOutputSelect(ByVal Channel As Byte, ByVal State As Boolean)
 
-    Dim Dummy As String
+    Dim OnOff As String
 
     Try
       EnableControls(False)
@@ -848,11 +848,11 @@ close1:
         Dim f As Integer
         f = SCPIWrite(_NGM, "INST OUT" & (Channel + 1).ToString)
         If State Then
-          Dummy = "ON"
+          OnOff = "ON"
         Else
-          Dummy = "OFF"
+          OnOff = "OFF"
         End If
-        f = SCPIWrite(_NGM, "OUTP:SEL " & Dummy)
+        f = SCPIWrite(_NGM, "OUTP:SEL " & OnOff)
         NGMStatusTextBox1.Text = "VISA Status = " & _NGM.Status.ToString
         f = VISAclose(_NGM)
       Else
@@ -911,18 +911,18 @@ close1:
       EnableControls(False)
       If _NGM.IsOpen OrElse OpenVISA(_NGM, NGMResourceComboBox.Text, 1000) Then
         ' The VISA connection is open.
-        Dim Dummy As String
+        Dim OnOff As String
         Dim cmd As String
         If State Then
-          Dummy = "ON"
+          OnOff = "ON"
         Else
-          Dummy = "OFF"
+          OnOff = "OFF"
         End If
         ' A two-channel instrument is switched with OUTP:GEN; a single-channel one with OUTP.
         If _NGM.Has2Channels Then
-          cmd = "OUTP:GEN " & Dummy
+          cmd = "OUTP:GEN " & OnOff
         Else
-          cmd = "OUTP " & Dummy
+          cmd = "OUTP " & OnOff
         End If
         Dim f As Integer
         f = SCPIWrite(_NGM, cmd)
