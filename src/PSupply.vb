@@ -321,7 +321,7 @@ Public Class PSupply
   Public Sub ReadOutputState()
     Dim s As String = ""
     Dim i, c As Integer
-    i = VISAread(_NGM, s)
+    i = VISARead(_NGM, s)
     _OutputOn = ((s = "1") Or (s.ToUpper = "ON"))
     If Not _OutputOn Then
       For c = 0 To ChannelCount - 1
@@ -470,7 +470,7 @@ Public Class PSupply
         Dim i As Integer
         ' *RCL and *SAV both use memory slot 7; LoadSetup and SaveSetup must keep the same number.
         i = SCPIWrite(_NGM, "*RCL 7")
-        i = VISAclose(_NGM)
+        i = VISAClose(_NGM)
       Else
         MessageBox.Show("Could not open connection to " & _NGM.Description & " " & _NGM.IDString & vbCrLf &
         "Check connection and resource string!", Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
@@ -492,7 +492,7 @@ Public Class PSupply
         ' The VISA connection is open.
         Dim i As Integer
         i = SCPIWrite(_NGM, "*SAV 7")
-        i = VISAclose(_NGM)
+        i = VISAClose(_NGM)
       Else
         MessageBox.Show("Could not open connection to " & _NGM.Description & " " & _NGM.IDString & vbCrLf &
         "Check connection and resource string!", Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
@@ -854,7 +854,7 @@ close1:
         End If
         f = SCPIWrite(_NGM, "OUTP:SEL " & OnOff)
         NGMStatusTextBox1.Text = "VISA Status = " & _NGM.Status.ToString
-        f = VISAclose(_NGM)
+        f = VISAClose(_NGM)
       Else
         MessageBox.Show("Could not open connection to the NGM." & vbCrLf &
           "Check connection and resource string!", Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
@@ -926,7 +926,7 @@ close1:
         End If
         Dim f As Integer
         f = SCPIWrite(_NGM, cmd)
-        f = VISAclose(_NGM)
+        f = VISAClose(_NGM)
       Else
         MessageBox.Show("Could not open connection to the NGM." & vbCrLf &
           "Check connection and resource string!", Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
@@ -964,7 +964,7 @@ close1:
             ChannelDisplay(c).Mode = OpMode.Off
           Next
         End If
-        f = VISAclose(_NGM)
+        f = VISAClose(_NGM)
       Else
         MessageBox.Show("Could not open connection to the NGM." & vbCrLf &
           "Check connection and resource string!", Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
