@@ -371,7 +371,6 @@ Public Class InstConn
     End Sub
 
     Private Sub Button3_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button3.Click
-        Dim Form2 As Form2 = New Form2()
         Dim AddressForm As Form2 = New Form2()
         With AddressForm
             .Text = "enter IP address"

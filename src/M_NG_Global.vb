@@ -292,7 +292,6 @@ Public Class M_NG_Global
     End Function
     Public Shared Function VISAStatusText(ByRef Instr As InstrumentConnection) As String
 
-        Dim B As New StringBuilder(256)
         Return Instr.Status.ToString
 
     End Function
@@ -769,9 +768,7 @@ Public Class M_NG_Global
         Return VISAOk(Instr)
     End Function
     Public Shared Function SCPIQuery(ByRef Instr As InstrumentConnection, ByVal Message As String, ByRef Response As String) As Boolean
-        Dim MSG As String
         SCPIQuery = False
-        MSG = String.Empty
         VISAWrite(Instr, Message & vbCrLf)
         VISARead(Instr, Response)
         ' The error queue is checked only after the reply has been read, so the SYST:ERR? answer
@@ -785,8 +782,7 @@ Public Class M_NG_Global
         VISAWrite(Instr, Message & vbCrLf)
     End Sub
     Public Shared Function SCPIQueryNC(ByRef Instr As InstrumentConnection, ByVal Message As String) As String
-        Dim Response As String = "", MSG As String
-        MSG = String.Empty
+        Dim Response As String = ""
         VISAWrite(Instr, Message & vbCrLf)
         VISARead(Instr, Response)
         Return Response
@@ -886,8 +882,6 @@ Public Class M_NG_Global
                                             ByRef USBAddress() As String, ByRef Ident() As String, ByRef TCPIPIdent() As String, ByRef USBIdent() As String) As Boolean
 
         Dim session As Integer
-        Dim sb As New StringBuilder(255)
-        Dim sb2 As New StringBuilder()
 
         Try
             AnnouncementBox.InfoText = "Scanning for Devices ...."
@@ -1048,12 +1042,11 @@ Public Class M_NG_Global
     End Sub
     '-----------------
     Public Shared Function VisaStatus(ByVal NGM As InstrumentConnection) As String
-        Dim Status As Integer
         Dim sb As New StringBuilder(256)
 
         ' viStatusDesc turns the last status code into readable text, whereas VISAStatusText
         ' returns only the number.
-        Status = viStatusDesc(NGM.InstrumentHandle, NGM.Status, sb)
+        viStatusDesc(NGM.InstrumentHandle, NGM.Status, sb)
 
         Return sb.ToString()
     End Function

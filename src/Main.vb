@@ -423,7 +423,6 @@ Public Class Main
         Dim Is1stRun As Boolean = False
         Dim Layout As Layout
         Dim BMS As Process
-        Dim quote As Char = Chr(34)
         Dim PSupply As PSupply
         Dim Script() As String = {}
 

@@ -120,7 +120,7 @@ Public Class PSupply
       ' The field is set first because SetOutputColor reads it.
       _OutputOn = value
 
-      Dim i, c As Integer
+      Dim c As Integer
 
       If Not value Then
         For c = 0 To ChannelCount - 1
@@ -408,13 +408,9 @@ Public Class PSupply
       If _NGM.IsOpen OrElse OpenVISA(_NGM, NGMResourceComboBox.Text, 1000) Then
         ' The VISA connection is open.
         Dim i As Integer
-        Dim d As Double
-        Dim s As String
         ' "INST OUT1" style selection, numbered from 1.
         i = SCPIWrite(_NGM, "INST OUT" & (Chan + 1).ToString)
-        d = ChannelDisplay(Chan).SVolt
-        s = d.ToString
-        i = SCPIWrite(_NGM, "VOLT " + s)
+        i = SCPIWrite(_NGM, "VOLT " & ChannelDisplay(Chan).SVolt.ToString)
         NGMStatusTextBox1.Text = "VISA Status = " & _NGM.Status.ToString
         ' The connection is closed after each setting, so the next call opens it again.
         i = VISAClose(_NGM)
@@ -440,12 +436,8 @@ Public Class PSupply
       If _NGM.IsOpen OrElse OpenVISA(_NGM, NGMResourceComboBox.Text, 1000) Then
         ' The VISA connection is open.
         Dim i As Integer
-        Dim d As Double
-        Dim s As String
         i = SCPIWrite(_NGM, "INST OUT" & (Chan + 1).ToString)
-        d = ChannelDisplay(Chan).SAmp
-        s = d.ToString
-        i = SCPIWrite(_NGM, "CURR " + s)
+        i = SCPIWrite(_NGM, "CURR " & ChannelDisplay(Chan).SAmp.ToString)
         NGMStatusTextBox1.Text = "VISA Status = " & _NGM.Status.ToString
         i = VISAClose(_NGM)
       Else
@@ -1022,8 +1014,6 @@ Public Sub TryConnect()
   Private Sub SendSCPIScript()
 
     Dim SCPIScript() As String = {}
-    Dim Response As String = ""
-    Dim i As Integer
 
     Try
 
