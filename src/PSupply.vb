@@ -211,10 +211,9 @@ Public Class PSupply
     ' called for the same channel.
     If _NGM.IsOpen OrElse OpenVISA(_NGM, NGMResourceComboBox.Text, 1000) Then
       ' The VISA connection is open.
-      Dim i As Integer
       ' Instrument channels are numbered from 1, so Chan 0 selects "INSTrument:NSELect 1".
-      i = VISAWrite(_NGM, "INSTrument:NSELect " & (Chan + 1).ToString & vbLf)
-      i = VISAWrite(_NGM, "MEASure:VOLTage?" & vbLf)
+      VISAWrite(_NGM, "INSTrument:NSELect " & (Chan + 1).ToString & vbLf)
+      VISAWrite(_NGM, "MEASure:VOLTage?" & vbLf)
     Else
       MessageBox.Show("Could not open connection to " & _NGM.Description & " " & _NGM.IDString & vbCrLf &
         "Check connection and resource string!", Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
@@ -226,9 +225,8 @@ Public Class PSupply
 
     If _NGM.IsOpen OrElse OpenVISA(_NGM, NGMResourceComboBox.Text, 1000) Then
       ' The VISA connection is open.
-      Dim i As Integer
-      i = VISAWrite(_NGM, "INSTrument:NSELect " & (Chan + 1).ToString & vbLf)
-      i = VISAWrite(_NGM, "MEASure:CURRent?" & vbLf)
+      VISAWrite(_NGM, "INSTrument:NSELect " & (Chan + 1).ToString & vbLf)
+      VISAWrite(_NGM, "MEASure:CURRent?" & vbLf)
     Else
       MessageBox.Show("Could not open connection to " & _NGM.Description & " " & _NGM.IDString & vbCrLf &
         "Check connection and resource string!", Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
@@ -240,8 +238,7 @@ Public Class PSupply
 
     If _NGM.IsOpen OrElse OpenVISA(_NGM, NGMResourceComboBox.Text, 1000) Then
       ' The VISA connection is open.
-      Dim i As Integer
-      i = VISAWrite(_NGM, "OUTP:GEN?" & vbLf)
+      VISAWrite(_NGM, "OUTP:GEN?" & vbLf)
     Else
       MessageBox.Show("Could not open connection to " & _NGM.Description & " " & _NGM.IDString & vbCrLf &
         "Check connection and resource string!", Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
@@ -253,9 +250,8 @@ Public Class PSupply
 
     If _NGM.IsOpen OrElse OpenVISA(_NGM, NGMResourceComboBox.Text, 1000) Then
       ' The VISA connection is open.
-      Dim i As Integer
-      i = VISAWrite(_NGM, "INSTrument:NSELect " & (Chan + 1).ToString & vbLf)
-      i = VISAWrite(_NGM, "OUTP:SEL?" & vbLf)
+      VISAWrite(_NGM, "INSTrument:NSELect " & (Chan + 1).ToString & vbLf)
+      VISAWrite(_NGM, "OUTP:SEL?" & vbLf)
     Else
       MessageBox.Show("Could not open connection to " & _NGM.Description & " " & _NGM.IDString & vbCrLf &
         "Check connection and resource string!", Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
@@ -265,9 +261,8 @@ Public Class PSupply
 
   Public Sub ReadVoltage(ByVal Chan As Byte)
     Dim s As String = ""
-    Dim i As Integer
     Dim Volts As Double
-    i = VISARead(_NGM, s)
+    VISARead(_NGM, s)
     ' A reply of exactly "NAN" sets the channel Off instead of being parsed as a number.
     If s = "NAN" Then
       ChannelDisplay(Chan).Mode = OpMode.Off
@@ -291,9 +286,8 @@ Public Class PSupply
 
   Public Sub ReadCurrent(ByVal Chan As Byte)
     Dim s As String = ""
-    Dim i As Integer
     Dim Amps As Double
-    i = VISARead(_NGM, s)
+    VISARead(_NGM, s)
     If s = "NAN" Then
       ChannelDisplay(Chan).Mode = OpMode.Off
       ChDisplay(Chan).UpdateMode()
@@ -305,8 +299,7 @@ Public Class PSupply
 
   Public Sub ReadOutputSelect(ByVal Chan As Byte)
     Dim s As String = ""
-    Dim i As Integer
-    i = VISARead(_NGM, s)
+    VISARead(_NGM, s)
     ' Only "1" or "ON" in any case counts as selected; any other reply counts as off.
     _OutputSelect(Chan) = ((s = "1") Or (s.ToUpper = "ON"))
     ' A channel shows CV only when it is selected and the main output is on.
@@ -320,8 +313,8 @@ Public Class PSupply
 
   Public Sub ReadOutputState()
     Dim s As String = ""
-    Dim i, c As Integer
-    i = VISARead(_NGM, s)
+    Dim c As Integer
+    VISARead(_NGM, s)
     _OutputOn = ((s = "1") Or (s.ToUpper = "ON"))
     If Not _OutputOn Then
       For c = 0 To ChannelCount - 1
@@ -341,7 +334,7 @@ Public Class PSupply
     ' Connects to the instrument, reads the settings, then disconnects.
 
     Dim s As String = ""
-    Dim i, c As Integer
+    Dim c As Integer
     Dim Volts, Amps, SetVolts As Double
     Dim WasVisible As Boolean
     Dim ChannelOutputOn As Boolean = False
@@ -361,23 +354,23 @@ Public Class PSupply
         WasVisible = ChDisplay(c).Visible
         ChDisplay(c).Show()
         ChDisplay(c).SuspendLayout()
-        i = SCPIWrite(_NGM, "INSTrument:NSELect " & (c + 1).ToString)
+        SCPIWrite(_NGM, "INSTrument:NSELect " & (c + 1).ToString)
         ' The reply is compared case-sensitively here, so only "ON" or "1" counts as on.
-        i = SCPIQuery(_NGM, "OUTPut?", s)
+        SCPIQuery(_NGM, "OUTPut?", s)
         ChannelOutputOn = (s = "ON") Or (s = "1")
-        i = SCPIQuery(_NGM, "SOURce:VOLTage?", s)
+        SCPIQuery(_NGM, "SOURce:VOLTage?", s)
         SetVolts = Val(s)
         ChDisplay(c).SVolt = SetVolts
-        i = SCPIQuery(_NGM, "SOURce:CURRent?", s)
+        SCPIQuery(_NGM, "SOURce:CURRent?", s)
         Amps = Val(s)
         ChDisplay(c).SAmp = Amps
 
         ' A channel whose output is off keeps its previous measured values and is only marked Off.
         If ChannelOutputOn Then
-          i = SCPIQuery(_NGM, "MEASure:VOLTage?", s)
+          SCPIQuery(_NGM, "MEASure:VOLTage?", s)
           Volts = Val(s)
           ChDisplay(c).MVolt = Volts
-          i = SCPIQuery(_NGM, "MEASure:CURRent?", s)
+          SCPIQuery(_NGM, "MEASure:CURRent?", s)
           Amps = Val(s)
           ChDisplay(c).MAmp = Amps
           ' The same ratio rule as ReadVoltage, using the setpoint just read back.
@@ -407,13 +400,12 @@ Public Class PSupply
 
       If _NGM.IsOpen OrElse OpenVISA(_NGM, NGMResourceComboBox.Text, 1000) Then
         ' The VISA connection is open.
-        Dim i As Integer
         ' "INST OUT1" style selection, numbered from 1.
-        i = SCPIWrite(_NGM, "INST OUT" & (Chan + 1).ToString)
-        i = SCPIWrite(_NGM, "VOLT " & ChannelDisplay(Chan).SVolt.ToString)
+        SCPIWrite(_NGM, "INST OUT" & (Chan + 1).ToString)
+        SCPIWrite(_NGM, "VOLT " & ChannelDisplay(Chan).SVolt.ToString)
         NGMStatusTextBox1.Text = "VISA Status = " & _NGM.Status.ToString
         ' The connection is closed after each setting, so the next call opens it again.
-        i = VISAClose(_NGM)
+        VISAClose(_NGM)
       Else
         MessageBox.Show("Could not open connection to " & _NGM.Description & " " & _NGM.IDString & vbCrLf &
         "Check connection and resource string!", Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
@@ -435,11 +427,10 @@ Public Class PSupply
 
       If _NGM.IsOpen OrElse OpenVISA(_NGM, NGMResourceComboBox.Text, 1000) Then
         ' The VISA connection is open.
-        Dim i As Integer
-        i = SCPIWrite(_NGM, "INST OUT" & (Chan + 1).ToString)
-        i = SCPIWrite(_NGM, "CURR " & ChannelDisplay(Chan).SAmp.ToString)
+        SCPIWrite(_NGM, "INST OUT" & (Chan + 1).ToString)
+        SCPIWrite(_NGM, "CURR " & ChannelDisplay(Chan).SAmp.ToString)
         NGMStatusTextBox1.Text = "VISA Status = " & _NGM.Status.ToString
-        i = VISAClose(_NGM)
+        VISAClose(_NGM)
       Else
         MessageBox.Show("Could not open connection to " & _NGM.Description & " " & _NGM.IDString & vbCrLf &
         "Check connection and resource string!", Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
@@ -459,10 +450,9 @@ Public Class PSupply
 
       If _NGM.IsOpen OrElse OpenVISA(_NGM, NGMResourceComboBox.Text, 1000) Then
         ' The VISA connection is open.
-        Dim i As Integer
         ' *RCL and *SAV both use memory slot 7; LoadSetup and SaveSetup must keep the same number.
-        i = SCPIWrite(_NGM, "*RCL 7")
-        i = VISAClose(_NGM)
+        SCPIWrite(_NGM, "*RCL 7")
+        VISAClose(_NGM)
       Else
         MessageBox.Show("Could not open connection to " & _NGM.Description & " " & _NGM.IDString & vbCrLf &
         "Check connection and resource string!", Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
@@ -482,9 +472,8 @@ Public Class PSupply
 
       If _NGM.IsOpen OrElse OpenVISA(_NGM, NGMResourceComboBox.Text, 1000) Then
         ' The VISA connection is open.
-        Dim i As Integer
-        i = SCPIWrite(_NGM, "*SAV 7")
-        i = VISAClose(_NGM)
+        SCPIWrite(_NGM, "*SAV 7")
+        VISAClose(_NGM)
       Else
         MessageBox.Show("Could not open connection to " & _NGM.Description & " " & _NGM.IDString & vbCrLf &
         "Check connection and resource string!", Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
@@ -688,12 +677,11 @@ close1:
   End Function
 
   Public Sub SendCommand(ByVal Cmd As String)
-    Dim f As Integer
 
     Try
       If _NGM.IsOpen OrElse OpenVISA(_NGM, NGMResourceComboBox.Text, 1000) Then
         ' The VISA connection is open.
-        f = VISAWrite(_NGM, Cmd & vbLf)
+        VISAWrite(_NGM, Cmd & vbLf)
       Else
         MessageBox.Show("Could not open connection to " & _NGM.Description & " " & _NGM.IDString & vbCrLf &
           "Check connection and resource string!", Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
@@ -709,13 +697,12 @@ close1:
 
   Public Function Query(ByVal Cmd As String) As String
     Dim Response As String = ""
-    Dim i As Integer
 
     Try
       If _NGM.IsOpen OrElse OpenVISA(_NGM, NGMResourceComboBox.Text, 1000) Then
         ' The VISA connection is open.
-        i = VISAWrite(_NGM, Cmd & vbLf)
-        i = VISARead(_NGM, Response)
+        VISAWrite(_NGM, Cmd & vbLf)
+        VISARead(_NGM, Response)
       Else
         MessageBox.Show("Could not open connection to " & _NGM.Description & " " & _NGM.IDString & vbCrLf &
         "Check connection and resource string!", Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
@@ -761,11 +748,10 @@ close1:
 
       If _NGM.IsOpen OrElse OpenVISA(_NGM, NGMResourceComboBox.Text, 1000) Then
         ' The VISA connection is open.
-        Dim f As Integer
-        f = SCPIQuery(_NGM, "*IDN?", Response)
+        SCPIQuery(_NGM, "*IDN?", Response)
         NGMIdentTextBox.Text = Response
         NGMStatusTextBox1.Text = "VISA Status = " & _NGM.Status.ToString
-        f = VISAClose(_NGM)
+        VISAClose(_NGM)
       Else
         MessageBox.Show("Could not open connection to the NGM." & vbCrLf &
           "Check connection and resource string!", Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
@@ -837,16 +823,15 @@ close1:
       EnableControls(False)
       If _NGM.IsOpen OrElse OpenVISA(_NGM, NGMResourceComboBox.Text, 1000) Then
         ' The VISA connection is open.
-        Dim f As Integer
-        f = SCPIWrite(_NGM, "INST OUT" & (Channel + 1).ToString)
+        SCPIWrite(_NGM, "INST OUT" & (Channel + 1).ToString)
         If State Then
           OnOff = "ON"
         Else
           OnOff = "OFF"
         End If
-        f = SCPIWrite(_NGM, "OUTP:SEL " & OnOff)
+        SCPIWrite(_NGM, "OUTP:SEL " & OnOff)
         NGMStatusTextBox1.Text = "VISA Status = " & _NGM.Status.ToString
-        f = VISAClose(_NGM)
+        VISAClose(_NGM)
       Else
         MessageBox.Show("Could not open connection to the NGM." & vbCrLf &
           "Check connection and resource string!", Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
@@ -874,9 +859,8 @@ close1:
       EnableControls(False)
       If _NGM.IsOpen OrElse OpenVISA(_NGM, NGMResourceComboBox.Text, 1000) Then
         ' The VISA connection is open.
-        Dim f As Integer
-        f = SCPIWrite(_NGM, "INST OUT" & (Channel + 1).ToString)
-        f = SCPIQuery(_NGM, "OUTP:SEL?", Response)
+        SCPIWrite(_NGM, "INST OUT" & (Channel + 1).ToString)
+        SCPIQuery(_NGM, "OUTP:SEL?", Response)
         _OutputSelect(Channel) = ((Response = "1") Or (Response.ToUpper = "ON"))
       Else
         MessageBox.Show("Could not open connection to the NGM." & vbCrLf &
@@ -916,9 +900,8 @@ close1:
         Else
           cmd = "OUTP " & OnOff
         End If
-        Dim f As Integer
-        f = SCPIWrite(_NGM, cmd)
-        f = VISAClose(_NGM)
+        SCPIWrite(_NGM, cmd)
+        VISAClose(_NGM)
       Else
         MessageBox.Show("Could not open connection to the NGM." & vbCrLf &
           "Check connection and resource string!", Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
@@ -947,8 +930,7 @@ close1:
       EnableControls(False)
       If _NGM.IsOpen OrElse OpenVISA(_NGM, NGMResourceComboBox.Text, 1000) Then
         ' The VISA connection is open.
-        Dim f As Integer
-        f = SCPIQuery(_NGM, "OUTP:GEN?", Response)
+        SCPIQuery(_NGM, "OUTP:GEN?", Response)
         _OutputOn = ((Response = "1") Or (Response.ToUpper = "ON"))
         ' Only the off state is pushed to the displays; an on reply leaves the modes unchanged.
         If Not _OutputOn Then
@@ -956,7 +938,7 @@ close1:
             ChannelDisplay(c).Mode = OpMode.Off
           Next
         End If
-        f = VISAClose(_NGM)
+        VISAClose(_NGM)
       Else
         MessageBox.Show("Could not open connection to the NGM." & vbCrLf &
           "Check connection and resource string!", Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
