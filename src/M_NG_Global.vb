@@ -750,14 +750,13 @@ Public Class M_NG_Global
         Return Instr.Status = 0
 
     End Function
-    Public Shared Function VISAClose(ByRef Instr As InstrumentConnection) As Boolean
+    Public Shared Sub VISAClose(ByRef Instr As InstrumentConnection)
         ' IsOpen is cleared even if viClose fails.
         If Instr.IsOpen Then
             Instr.Status = viClose(Instr.InstrumentHandle)
             Instr.IsOpen = False
         End If
-        Return Instr.Status = 0
-    End Function
+    End Sub
     '-----------------
     'SCPI
     '-----------------
