@@ -117,7 +117,7 @@ Public Class InstConn
                 If Me.GPIBAddresses(i) <> Nothing And Me._GPIBIdentStrings(i) <> Nothing Then
                     For j As Integer = 0 To Me._InstrumentDesc.Length - 1
                         If Me._GPIBIdentStrings(i).Contains(Me._InstrumentDesc(j)) Then
-                            Me.ComboBox1.Items.Add("GPIB0::" & Me.GPIBAddresses(i).ToString & ": " & Me._GPIBIdentStrings(i).ToString)
+                            Me.ComboBox1.Items.Add("GPIB0::" & Me.GPIBAddresses(i) & ": " & Me._GPIBIdentStrings(i))
                             Me.RadioButton1.Enabled = True
                         End If
                     Next

@@ -12,8 +12,8 @@ Public Class Layout
     End Get
     Set(value As Byte)
       ' Values outside the current Minimum to Maximum are ignored, keeping the previous value.
-      If CDec(value) >= ColumnNumericUpDown.Minimum And CDec(value) <= ColumnNumericUpDown.Maximum Then
-        ColumnNumericUpDown.Value = CDec(value)
+      If value >= ColumnNumericUpDown.Minimum And value <= ColumnNumericUpDown.Maximum Then
+        ColumnNumericUpDown.Value = value
       End If
     End Set
   End Property
@@ -25,10 +25,10 @@ Public Class Layout
       ' Limits outside 1 to 100 are ignored, and 0 would fall below the designer Minimum of 1.
       If value > 0 And value <= 100 Then
         ' Lower the current value before the limit, e.g. value 15 with new limit 10 becomes 10.
-        If ColumnNumericUpDown.Value > CDec(value) Then
-          ColumnNumericUpDown.Value = CDec(value)
+        If ColumnNumericUpDown.Value > value Then
+          ColumnNumericUpDown.Value = value
         End If
-        ColumnNumericUpDown.Maximum = CDec(value)
+        ColumnNumericUpDown.Maximum = value
       End If
     End Set
   End Property
@@ -37,8 +37,8 @@ Public Class Layout
       Return CByte(RowNumericUpDown.Value)
     End Get
     Set(value As Byte)
-      If CDec(value) >= RowNumericUpDown.Minimum And CDec(value) <= RowNumericUpDown.Maximum Then
-        RowNumericUpDown.Value = CDec(value)
+      If value >= RowNumericUpDown.Minimum And value <= RowNumericUpDown.Maximum Then
+        RowNumericUpDown.Value = value
       End If
     End Set
   End Property
@@ -48,10 +48,10 @@ Public Class Layout
     End Get
     Set(value As Byte)
       If value > 0 And value <= 100 Then
-        If RowNumericUpDown.Value > CDec(value) Then
-          RowNumericUpDown.Value = CDec(value)
+        If RowNumericUpDown.Value > value Then
+          RowNumericUpDown.Value = value
         End If
-        RowNumericUpDown.Maximum = CDec(value)
+        RowNumericUpDown.Maximum = value
       End If
     End Set
   End Property

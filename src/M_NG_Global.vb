@@ -829,9 +829,9 @@ Public Class M_NG_Global
                             ' address "12" at index 2. "GPIB0::12::3::INSTR" splits into seven
                             ' parts and is rebuilt as "GPIB0::12::99::INSTR" (3 + 96).
                             If sa.Length > 6 Then
-                                devString = sa(0) & "::" & Address(Address.Length - 1).ToString & "::" & (Val(sa(4)) + 96).ToString & "::INSTR"
+                                devString = sa(0) & "::" & Address(Address.Length - 1) & "::" & (Val(sa(4)) + 96).ToString & "::INSTR"
                             Else
-                                devString = sa(0) & "::" & Address(Address.Length - 1).ToString & "::INSTR"
+                                devString = sa(0) & "::" & Address(Address.Length - 1) & "::INSTR"
                             End If
 
                         Else

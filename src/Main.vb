@@ -761,8 +761,8 @@ Public Class Main
     ''' </summary>
     Private Sub Main_KeyPress(sender As Object, e As System.Windows.Forms.KeyPressEventArgs) Handles Me.KeyPress
 
-        If CStr(e.KeyChar) = "S" Then Run = True
-        If (CStr(e.KeyChar) = "B") Or (CStr(e.KeyChar) = "C") Then Run = False
+        If e.KeyChar = "S" Then Run = True
+        If (e.KeyChar = "B") Or (e.KeyChar = "C") Then Run = False
 
     End Sub
 
