@@ -205,18 +205,18 @@ Public Class M_NG_Global
 
             'viOpenDefaultRM
             Instr.Status = viOpenDefaultRM(RM)
-            If Instr.Status <> 0 Then
+            If Instr.Status <> VI_SUCCESS Then
 
                 Throw New AbortException(Instr.Description & " VISA Error" & vbCrLf & VISAStatusText(Instr))
             End If
 
             'viOpen
             Instr.Status = viOpen(RM, Descriptor, 0, Tmo, Instr.InstrumentHandle)
-            If Instr.Status = 0 Then
+            If Instr.Status = VI_SUCCESS Then
 
                 'viSetAttribute
                 Instr.Status = viSetAttribute(Instr.InstrumentHandle, VI_ATTR_TMO_VALUE, 1000)
-                If Instr.Status = 0 Then
+                If Instr.Status = VI_SUCCESS Then
 
                 If VISATryWrite(Instr, "*IDN?" & vbLf) Then
                     If VISATryRead(Instr, S) Then
@@ -243,7 +243,7 @@ Public Class M_NG_Global
                 Instr.Status = viSetAttribute(Instr.InstrumentHandle, VI_ATTR_TMO_VALUE, 60000)
                 ' After identification the timeout is 60 s, for the commands and file transfers
                 ' that follow.
-                If Instr.Status <> 0 Then
+                If Instr.Status <> VI_SUCCESS Then
 
                     'Is this Statuscode of interest? 101, -520, -521, 36769, -1073676287
                     Throw New AbortException(Instr.Description & " VISA Error" & vbCrLf & VISAStatusText(Instr))
@@ -252,7 +252,7 @@ Public Class M_NG_Global
 
                 'Clean up error log in instrument
 
-                If (Instr.IsOpen And Instr.Status = 0) Then
+                If (Instr.IsOpen And Instr.Status = VI_SUCCESS) Then
 
                     'Get Resources in use
                     If Not _NGM_Resources.Contains(Descriptor) Then _NGM_Resources.Add(Descriptor)
@@ -282,7 +282,7 @@ Public Class M_NG_Global
 
 
             End If
-            Return Instr.Status = 0
+            Return Instr.Status = VI_SUCCESS
 
         Catch ex As Exception
             MessageBox.Show("Connection error", "Open VISA", MessageBoxButtons.OK, MessageBoxIcon.Error)
@@ -310,10 +310,10 @@ Public Class M_NG_Global
             ' in "*IDN?" & vbLf. Characters outside ASCII are sent as "?".
             ASCII.GetBytes(Message & vbCrLf, 0, Message.Length, Buffer, 0)
             Instr.Status = viWrite(Instr.InstrumentHandle, Buffer, Message.Length, RetCount)
-            If Instr.Status <> 0 Then
+            If Instr.Status <> VI_SUCCESS Then
                 Throw New AbortException(Instr.Description & " VISA Error" & vbCrLf & VISAStatusText(Instr))
             End If
-            Return Instr.Status = 0
+            Return Instr.Status = VI_SUCCESS
 
         Catch ex As Exception
             MessageBox.Show("Write error", "VISAWrite", MessageBoxButtons.OK, MessageBoxIcon.Error)
@@ -332,10 +332,10 @@ Public Class M_NG_Global
                 ' SCPI wrappers put the trailing vbCrLf into Message itself.
                 ASCII.GetBytes(Message & vbCrLf, 0, Message.Length, Buffer, 0)
                 Instr.Status = viWrite(Instr.InstrumentHandle, Buffer, Message.Length, RetCount)
-                If Instr.Status <> 0 Then
+                If Instr.Status <> VI_SUCCESS Then
                     Throw New AbortException(Instr.Description & " VISA Error" & vbCrLf & VISAStatusText(Instr))
                 End If
-                Return Instr.Status = 0
+                Return Instr.Status = VI_SUCCESS
             Else
                 MessageBox.Show("No connection open", "VISAWrite", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
                 Return False
@@ -357,10 +357,10 @@ Public Class M_NG_Global
 
             If Instr.IsOpen Then
                 Instr.Status = viWrite(Instr.InstrumentHandle, Buffer, Buffer.Length, RetCount)
-                If Instr.Status <> 0 Then
+                If Instr.Status <> VI_SUCCESS Then
                     Throw New AbortException(Instr.Description & " VISA Error" & vbCrLf & VISAStatusText(Instr))
                 End If
-                Return Instr.Status = 0
+                Return Instr.Status = VI_SUCCESS
             Else
                 MessageBox.Show("No connection open", "VISAWrite", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
                 Return False
@@ -595,7 +595,7 @@ Public Class M_NG_Global
                     ' termination character inside binary file data from cutting the transfer
                     ' short.
                     Instr.Status = viSetAttribute(Instr.InstrumentHandle, VI_ATTR_ASRL_END_IN, VI_ASRL_END_NONE)
-                    If Instr.Status <> 0 Then
+                    If Instr.Status <> VI_SUCCESS Then
                         Throw New AbortException(Instr.Description & " VISA Error" & vbCrLf & VISAStatusText(Instr))
                     End If
                 End If
@@ -632,7 +632,7 @@ Public Class M_NG_Global
                         ' The termination-character end condition comes back here, and on the
                         ' early returns and the exception path in Finally.
                         Instr.Status = viSetAttribute(Instr.InstrumentHandle, VI_ATTR_ASRL_END_IN, VI_ASRL_END_TERMCHAR)
-                        If Instr.Status <> 0 Then
+                        If Instr.Status <> VI_SUCCESS Then
                             Throw New AbortException(Instr.Description & " VISA Error" & vbCrLf & VISAStatusText(Instr))
                         End If
                     End If
@@ -660,7 +660,7 @@ Public Class M_NG_Global
         Try
             If Instr.IsOpen Then
                 VISAWrite(Instr, "SYST:ERR?" & vbLf)
-                If Instr.Status = 0 Then
+                If Instr.Status = VI_SUCCESS Then
 
                     VISARead(Instr, MSG)
                     Return MSG
@@ -747,7 +747,7 @@ Public Class M_NG_Global
         Else
             Instr.Status = viSetAttribute(Instr.InstrumentHandle, VI_ATTR_SEND_END_EN, VI_FALSE)
         End If
-        Return Instr.Status = 0
+        Return Instr.Status = VI_SUCCESS
 
     End Function
     Public Shared Sub VISAClose(ByRef Instr As InstrumentConnection)
@@ -814,7 +814,7 @@ Public Class M_NG_Global
         Instr.Status = viFindRsrc(Session, deviceType & "?*INSTR", findHandle, findCount, sb)
         If findCount > 0 Then
             For i = 0 To findCount - 1
-                If Instr.Status = 0 Then
+                If Instr.Status = VI_SUCCESS Then
                     s = sb.ToString()
                     sa = s.Split(":"c)
                     If sa(0).Contains(deviceType) Then
